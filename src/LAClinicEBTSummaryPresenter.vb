@@ -156,7 +156,7 @@ Public Class LAClinicEBTSummaryPresenter
         End Try
     End Sub
 
-    Public Function Setsecurity(ByVal viewName As String, ByVal LAID As Guid, ByVal clinicId As Guid?) As TALMEBEX.Infrastructure.Interface.IUnitAccess
+    Public Function Setsecurity(ByVal viewName As String, ByVal LAID As Guid, Optional ByVal clinicId As Guid? = Nothing) As TALMEBEX.Infrastructure.Interface.IUnitAccess
         ' Passing True to Get makes CAB throw if the security service is not registered.
         Return WorkItem.Services.Get(Of ISecurityService)(True).GetUnitPermission(viewName, LAID, clinicId)
     End Function

@@ -258,7 +258,7 @@ Partial Class OPLAClinicEBTCardInventoryAdjustments
         'colEndCardNumber
         '
         Me.colEndCardNumber.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None
-        Me.colEndCardNumber.DataPropertyName = "EndCardNr"
+        Me.colEndCardNumber.DataPropertyName = "EndCardNumber"
         DataGridViewCellStyle9.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleRight
         Me.colEndCardNumber.DefaultCellStyle = DataGridViewCellStyle9
         Me.colEndCardNumber.HeaderText = "End PAN"
@@ -272,7 +272,7 @@ Partial Class OPLAClinicEBTCardInventoryAdjustments
         Me.colAdjustmentDate.BindType = TALMEBEX.Infrastructure.Control.WICDateTimePicker.BindTypes.Internal
         Me.colAdjustmentDate.CanBeNull = True
         Me.colAdjustmentDate.CustomFormat = "MM/dd/yyyy"
-        Me.colAdjustmentDate.DataPropertyName = "AdjustmentDate"
+        Me.colAdjustmentDate.DataPropertyName = "AdjustmentDt"
         Me.colAdjustmentDate.DateType = TALMEBEX.Infrastructure.Control.WICDateTimePicker.DateTypes.Normal
         DataGridViewCellStyle3.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         Me.colAdjustmentDate.DefaultCellStyle = DataGridViewCellStyle3

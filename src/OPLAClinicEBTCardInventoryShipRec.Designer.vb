@@ -274,7 +274,7 @@ Partial Class OPLAClinicEBTCardInventoryShipRec
         Me.dtmReceivedDate.CalendarMonthBackground = System.Drawing.Color.Empty
         Me.dtmReceivedDate.CanBeNull = True
         Me.dtmReceivedDate.CustomFormat = "MM/dd/yyyy"
-        Me.dtmReceivedDate.DataBindings.Add(New TALMEBEX.Infrastructure.Control.WicBinding("NullableOffset", Me.bsShipments, "ReceivedDate", True, System.Windows.Forms.DataSourceUpdateMode.Never))
+        Me.dtmReceivedDate.DataBindings.Add(New TALMEBEX.Infrastructure.Control.WicBinding("NullableOffset", Me.bsShipments, "ReceivedDt", True, System.Windows.Forms.DataSourceUpdateMode.Never))
         Me.dtmReceivedDate.DateAsSaved = New System.DateTimeOffset(1, 1, 1, 0, 0, 0, 0, System.TimeSpan.Parse("00:00:00"))
         Me.dtmReceivedDate.DateOnly = New Date(CType(0, Long))
         Me.dtmReceivedDate.DateType = TALMEBEX.Infrastructure.Control.WICDateTimePicker.DateTypes.DateOnly
@@ -506,7 +506,7 @@ Partial Class OPLAClinicEBTCardInventoryShipRec
         'colQuantity
         '
         Me.colQuantity.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None
-        Me.colQuantity.DataPropertyName = "adjQuantity"
+        Me.colQuantity.DataPropertyName = "Quantity"
         DataGridViewCellStyle34.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleRight
         Me.colQuantity.DefaultCellStyle = DataGridViewCellStyle34
         Me.colQuantity.FillWeight = 72.94118!

@@ -101,7 +101,7 @@ Partial Public Class OPLAClinicEBTCardInventoryShipRec
         If Not Me.CurrentShippedItem Is Nothing Then
             ' The received date defaults to now. ResetBindings shows it in the picker, whose
             ' binding never writes back on its own.
-            Me.CurrentShippedItem.ReceivedDate = DateTime.Now
+            Me.CurrentShippedItem.ReceivedDt = DateTime.Now
             bsShipments.ResetBindings(False)
             ' Navigation and the filters stay locked until the shipment validates, so an invalid
             ' edit cannot be left.

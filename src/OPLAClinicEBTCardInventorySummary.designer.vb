@@ -92,7 +92,7 @@ Partial Class OPLAClinicEBTCardInventorySummary
         'lblWarningValue
         '
         Me.lblWarningValue.AutoSize = True
-        Me.lblWarningValue.DataBindings.Add(New TALMEBEX.Infrastructure.Control.WicBinding("Text", Me.bsSummary, "WarningMessage", True))
+        Me.lblWarningValue.DataBindings.Add(New TALMEBEX.Infrastructure.Control.WicBinding("Text", Me.bsSummary, "Message", True))
         Me.lblWarningValue.Location = New System.Drawing.Point(193, 270)
         Me.lblWarningValue.Name = "lblWarningValue"
         Me.extBase.SetRequired(Me.lblWarningValue, False)
@@ -204,7 +204,7 @@ Partial Class OPLAClinicEBTCardInventorySummary
         'txtReplenishmentThreshold
         '
         Me.extBase.SetCanBeNegative(Me.txtReplenishmentThreshold, False)
-        Me.txtReplenishmentThreshold.DataBindings.Add(New TALMEBEX.Infrastructure.Control.WicBinding("Text", Me.bsSummary, "ReplQty", True, System.Windows.Forms.DataSourceUpdateMode.OnValidation, Nothing, "#,###"))
+        Me.txtReplenishmentThreshold.DataBindings.Add(New TALMEBEX.Infrastructure.Control.WicBinding("Text", Me.bsSummary, "ReplenishmentQty", True, System.Windows.Forms.DataSourceUpdateMode.OnValidation, Nothing, "#,###"))
         Me.extBase.SetIntegerLength(Me.txtReplenishmentThreshold, CType(0, Byte))
         Me.txtReplenishmentThreshold.Location = New System.Drawing.Point(349, 165)
         Me.txtReplenishmentThreshold.MaxLength = 8
