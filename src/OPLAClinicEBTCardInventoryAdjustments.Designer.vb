@@ -188,7 +188,6 @@ Partial Class OPLAClinicEBTCardInventoryAdjustments
         'bsAdjustments
         '
         Me.bsAdjustments.DataMember = "cFilteredAdjustmentList"
-        Me.bsAdjustments.DataSource = GetType(TALMEBEX.LAClinicEBTInventory.Interface.BusinessEntities.cLAClinicEBTStockDatasetEntity)
         '
         'lblLocalAgency
         '

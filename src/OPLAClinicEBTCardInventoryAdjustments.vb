@@ -324,6 +324,7 @@ Partial Public Class OPLAClinicEBTCardInventoryAdjustments
     Private Sub bsAdjustments_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles bsAdjustments.PositionChanged
 
         Dim oEBTStockAdjust As LAClinicEBTInventory.Interface.BusinessEntities.cEBTStockLocalAdjustment
+        If bsAdjustments.Position < 0 Then Return
         oEBTStockAdjust = bsAdjustments.Current
 
         If oEBTStockAdjust Is Nothing Then Return

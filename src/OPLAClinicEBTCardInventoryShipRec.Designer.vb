@@ -255,7 +255,6 @@ Partial Class OPLAClinicEBTCardInventoryShipRec
         'bsNotReceivedReason
         '
         Me.bsNotReceivedReason.DataMember = "cCodeList"
-        Me.bsNotReceivedReason.DataSource = GetType(TALMEBEX.CodeController.Interface.BusinessEntities.cCodeType)
         '
         'bsShipmentDetail
         '
@@ -265,7 +264,6 @@ Partial Class OPLAClinicEBTCardInventoryShipRec
         'bsShipments
         '
         Me.bsShipments.DataMember = "cFilteredShipmentList"
-        Me.bsShipments.DataSource = GetType(TALMEBEX.LAClinicEBTInventory.Interface.BusinessEntities.cLAClinicEBTStockDatasetEntity)
         '
         'dtmReceivedDate
         '

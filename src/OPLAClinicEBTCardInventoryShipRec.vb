@@ -80,7 +80,7 @@ Partial Public Class OPLAClinicEBTCardInventoryShipRec
     ''' </summary>
     ''' <remarks></remarks>
     Protected Overrides Sub SetSecurity()
-        If Me.ViewName IsNot Nothing AndAlso _presenter.Data.cFilteredShipmentList.Count > 0 Then
+        If Me.ViewName IsNot Nothing AndAlso _presenter.Data.cFilteredShipmentList.Count > 0 AndAlso bsShipments.Position >= 0 Then
             Dim _currentLA As cEBTStockStateShipment = CType(_presenter.Data.cFilteredShipmentList(bsShipments.Position), cEBTStockStateShipment)
             Dim Local As IUnitAccess = CType(_presenter.Setsecurity(_currentLA.LA_ID, _currentLA.Cln_ID), IUnitAccess)
             If Not Local Is Nothing Then
@@ -144,6 +144,7 @@ Partial Public Class OPLAClinicEBTCardInventoryShipRec
         ' is in place.
         _dataBind = False
         bsShipments.DataSource = _presenter.Data
+        bsShipmentDetail.DataMember = "cEBTStockStateShipmentDetailList"
         bsNotReceivedReason.DataSource = _presenter.NotReceivedReason
         Me.NavigatorControl.DisplayMember = "ShippedDate"
         Me.NavigatorControl.ValueMember = "ID"
@@ -360,7 +361,7 @@ Partial Public Class OPLAClinicEBTCardInventoryShipRec
 
     Private Function EnableButtonVerify() As Boolean
         Dim _flag As Boolean = False
-        If Not bsShipments.Current Is Nothing Then
+        If bsShipments.Position >= 0 AndAlso Not bsShipments.Current Is Nothing Then
             Dim _stateShipment As cEBTStockStateShipment = CType(bsShipments.Current, cEBTStockStateShipment)
 
             ' This is true only when the Received Not Verified filter is selected, since the three

@@ -87,7 +87,6 @@ Partial Class OPLAClinicEBTCardInventorySummary
         'bsSummary
         '
         Me.bsSummary.DataMember = "cFilteredThresholdList"
-        Me.bsSummary.DataSource = GetType(TALMEBEX.LAClinicEBTInventory.Interface.BusinessEntities.cLAClinicEBTStockDatasetEntity)
         '
         'lblWarningValue
         '

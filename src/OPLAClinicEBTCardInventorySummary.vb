@@ -97,7 +97,7 @@ Public Class OPLAClinicEBTCardInventorySummary
         ' Assign Security
         If Not Me.ViewName Is Nothing Then
 
-            If Me._presenter.Data.cFilteredThresholdList.Count > 0 Then
+            If Me._presenter.Data.cFilteredThresholdList.Count > 0 AndAlso Me.bsSummary.Position >= 0 Then
 
                 ' This indexes the filtered list by the binding position, so the binding order
                 ' must match cFilteredThresholdList.

@@ -1,0 +1,143 @@
+' Stand-in for the host shell's main window: navigation, workspace, toolbar, status bar and message list.
+Imports System.ComponentModel
+Imports System.Reflection
+Imports Microsoft.Practices.CompositeUI
+Imports Microsoft.Practices.CompositeUI.EventBroker
+Imports TALMEBEX.ErrorMessageController.Interface.BusinessEntities
+Imports TALMEBEX.Infrastructure.Interface
+Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
+Imports TALMEBEX.Infrastructure.Interface.Constants
+Imports TALMEBEX.Infrastructure.Layout
+Imports TALMEBEX.LAClinicEBTInventory
+
+Public Class MainForm
+    Inherits Form
+
+    Public Const ModuleName As String = "LA/Clinic EBT Card Inventory"
+
+    Private ReadOnly _workItem As WorkItem
+    Private ReadOnly _views As New Dictionary(Of String, Type) From {
+        {"Summary", GetType(OPLAClinicEBTCardInventorySummary)},
+        {"Shipment Receiving", GetType(OPLAClinicEBTCardInventoryShipRec)},
+        {"Adjustments", GetType(OPLAClinicEBTCardInventoryAdjustments)}}
+
+    Public ReadOnly Navigation As New TreeView With {.Dock = DockStyle.Left, .Width = 230, .HideSelection = False}
+    Public ReadOnly Workspace As New WorkspacePanel With {.Dock = DockStyle.Fill}
+    Public ReadOnly Toolbar As New ToolStrip
+    Public ReadOnly StatusBar As New StatusStrip
+    Public ReadOnly StatusLabel As New ToolStripStatusLabel With {.Spring = True, .TextAlign = ContentAlignment.MiddleLeft}
+    Public ReadOnly Messages As New ListBox With {.Dock = DockStyle.Bottom, .Height = 80}
+    ''' <summary>Everything that takes input; disabled while a status update asks for a lock.</summary>
+    Public ReadOnly Body As New Panel With {.Dock = DockStyle.Fill}
+    Public Property CurrentView As BaseClass_Form
+
+    Public Sub New(ByVal rootWorkItem As WorkItem)
+        _workItem = rootWorkItem
+        Text = "TALMEBEX - " & ModuleName
+        Size = New Size(1150, 780)
+        ' The views' 13-pixel labels fit Mono's default face only at this size.
+        Font = New Font(Font.FontFamily, 7.5F)
+
+        Toolbar.Items.Add(New ToolStripButton("&Close", Nothing, Sub() CloseCurrentView()))
+        StatusBar.Items.Add(StatusLabel)
+        Body.Controls.AddRange(New Control() {Workspace, Navigation, Messages, Toolbar})
+        Controls.AddRange(New Control() {Body, StatusBar})
+
+        Dim moduleNode As TreeNode = Navigation.Nodes.Add(ModuleName)
+        For Each viewName As String In _views.Keys
+            moduleNode.Nodes.Add(viewName)
+        Next
+        moduleNode.Expand()
+        AddHandler Navigation.AfterSelect, Sub(sender, e) If e.Node.Parent IsNot Nothing Then ShowView(e.Node.Text)
+
+        _workItem.Workspaces.Add(WorkspaceNames.MainWorkspace, Workspace)
+        _workItem.UIExtensionSites.RegisterSite(UIExtensionSiteNames.MainToolbar, Toolbar)
+        _workItem.UIExtensionSites.RegisterSite(UIExtensionSiteNames.SystemMessage, StatusBar)
+        _workItem.Items.Add(Me)
+    End Sub
+
+#Region " Views "
+
+    ''' <summary>
+    ''' Opens a view of the module. An open view is first told that the user moves within the module
+    ''' ("LA/Clinic EBT") and then asked to close ("CloseYourView"); the new view opens only when it closed.
+    ''' </summary>
+    Public Function ShowView(ByVal viewName As String) As Boolean
+        If CurrentView IsNot Nothing Then
+            If CurrentView.ViewName = ModuleName & " - " & viewName Then Return True
+            Publish("LA/Clinic EBT")
+            If Not CloseCurrentView() Then Return False
+        End If
+        Dim view As BaseClass_Form = CType(_workItem.SmartParts.AddNew(_views(viewName)), BaseClass_Form)
+        view.ViewName = ModuleName & " - " & view.HeaderText
+        ReportItemChanges(view)
+        CurrentView = view
+        _workItem.Workspaces(WorkspaceNames.MainWorkspace).Show(view)
+        Return True
+    End Function
+
+    ''' <summary>The Close button: asks the open view to close; True when it did.</summary>
+    Public Function CloseCurrentView() As Boolean
+        If CurrentView Is Nothing OrElse Not Publish("CloseYourView") Then Return CurrentView Is Nothing
+        _workItem.SmartParts.Remove(CurrentView)
+        CurrentView = Nothing
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' .NET's BindingSource reports a property change of its current item as ItemChanged, and the
+    ''' views validate on it; Mono's does not, so the shell adds it to the views it shows.
+    ''' </summary>
+    Private Shared Sub ReportItemChanges(ByVal view As Form)
+        For Each field As FieldInfo In view.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic)
+            Dim source As BindingSource = TryCast(field.GetValue(view), BindingSource)
+            If source Is Nothing Then Continue For
+            Dim current As INotifyPropertyChanged = Nothing
+            Dim changed As PropertyChangedEventHandler = Sub(sender, e) source.ResetCurrentItem()
+            Dim follow As EventHandler = Sub(sender, e)
+                                             If current IsNot Nothing Then RemoveHandler current.PropertyChanged, changed
+                                             current = If(source.Position < 0 OrElse source.Position >= source.Count, Nothing, TryCast(source.Current, INotifyPropertyChanged))
+                                             If current IsNot Nothing Then AddHandler current.PropertyChanged, changed
+                                         End Sub
+            AddHandler source.PositionChanged, follow
+            AddHandler source.ListChanged, Sub(sender, e) follow(sender, e)
+        Next
+    End Sub
+
+    Private Function Publish(ByVal topic As String) As Boolean
+        Dim e As New EventArgs(Of Boolean)(True)
+        _workItem.EventTopics(topic).Fire(Me, e, _workItem, PublicationScope.Global)
+        Return e.Data
+    End Function
+
+    Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
+        e.Cancel = Not Publish("Close")
+        MyBase.OnFormClosing(e)
+    End Sub
+
+#End Region
+
+#Region " Subscriptions "
+
+    <EventSubscription("StatusUpdate", ThreadOption.UserInterface)> _
+    Public Sub OnStatusUpdate(ByVal sender As Object, ByVal e As EventArgs(Of String))
+        StatusLabel.Text = e.Data
+    End Sub
+
+    <EventSubscription("StatusUpdateWithLock", ThreadOption.UserInterface)> _
+    Public Sub OnStatusUpdateWithLock(ByVal sender As Object, ByVal e As EventArgs(Of String, Boolean))
+        StatusLabel.Text = e.Data
+        Body.Enabled = Not e.Data2
+    End Sub
+
+    <EventSubscription("ShowMessages", ThreadOption.UserInterface)> _
+    Public Sub OnShowMessages(ByVal sender As Object, ByVal e As EventArgs(Of ClientList(Of cErrorMessage)))
+        Messages.Items.Clear()
+        For Each message As cErrorMessage In e.Data
+            Messages.Items.Add(message.PublicErrorDc)
+        Next
+    End Sub
+
+#End Region
+
+End Class
