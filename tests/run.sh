@@ -3,7 +3,8 @@
 set -eu
 cd "$(dirname "$0")/.."
 dotnet build TALMEBEX.slnx -nologo -v q
-runner="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+packages=$(dotnet nuget locals global-packages --list | sed "s/^global-packages: //")
+runner="${packages%/}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 dll=tests/LAClinicEBTInventory.Tests/bin/Debug/net48/LAClinicEBTInventory.Tests.dll
 xml=tests/LAClinicEBTInventory.Tests/bin/results.xml
 rm -f "$xml"
