@@ -52,47 +52,17 @@ Namespace EntityTranslators
         Inherits EntityMapperTranslator(Of [Interface].BusinessEntities.cEBTCardTransaction,
                                        Services.Operations.BusinessObjects.EBTCardTransaction)
 
-#Region " Constructors "
-
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(stfpId As Guid, users As Dictionary(Of Guid, String))
-            _stfpId = stfpId
-            _users = users
-        End Sub
-
-#End Region
-
 #Region " Fields "
 
-        Private _stfpId As Guid
         Private _users As Dictionary(Of Guid, String)
-
-#End Region
-
-#Region " Properties "
-
-        Public Overridable Property StfpID As Guid
-            Get
-                Return _stfpId
-            End Get
-            Set(value As Guid)
-                _stfpId = value
-            End Set
-        End Property
 
 #End Region
 
 #Region " Helper "
 
         Private Function GetStfpID() As Guid
-            If _stfpId.Equals(Guid.Empty) Then
-                Dim loginSvc As ILoginService = New LoginService()
-                Return loginSvc.GetStfpID()
-            End If
-            Return _stfpId
+            Dim loginSvc As ILoginService = New LoginService()
+            Return loginSvc.GetStfpID()
         End Function
 
         Private Function GetUserName(id As Guid) As String
