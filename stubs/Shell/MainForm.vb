@@ -71,6 +71,7 @@ Public Class MainForm
         Dim view As BaseClass_Form = CType(_workItem.SmartParts.AddNew(_views(viewName)), BaseClass_Form)
         view.ViewName = ModuleName & " - " & view.HeaderText
         ReportItemChanges(view)
+        FollowLists(view)
         CurrentView = view
         _workItem.Workspaces(WorkspaceNames.MainWorkspace).Show(view)
         Return True
@@ -103,6 +104,65 @@ Public Class MainForm
             AddHandler source.ListChanged, Sub(sender, e) follow(sender, e)
         Next
     End Sub
+
+    ''' <summary>
+    ''' .NET's grid binds its columns again when its list gets items of another kind, its combo box
+    ''' cells show the DisplayMember and store the ValueMember, and a combo box shows an item whose
+    ''' DisplayMember is empty as blank; Mono's do none of these, so the shell adds them to the views it shows.
+    ''' </summary>
+    Private Shared Sub FollowLists(ByVal view As Form)
+        For Each field As FieldInfo In view.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic)
+            Dim combo As ComboBox = TryCast(field.GetValue(view), ComboBox)
+            If combo IsNot Nothing Then
+                combo.FormattingEnabled = True
+                AddHandler combo.Format, Sub(sender, e) If e.Value Is e.ListItem AndAlso combo.DisplayMember <> "" Then e.Value = String.Empty
+            End If
+            Dim grid As DataGridView = TryCast(field.GetValue(view), DataGridView)
+            Dim source As BindingSource = If(grid Is Nothing, Nothing, TryCast(grid.DataSource, BindingSource))
+            If source Is Nothing Then Continue For
+            Dim boundTo As Type = ListBindingHelper.GetListItemType(source.List)
+            AddHandler source.ListChanged, Sub(sender, e)
+                                               If e.ListChangedType <> ListChangedType.Reset OrElse ListBindingHelper.GetListItemType(source.List) Is boundTo Then Return
+                                               boundTo = ListBindingHelper.GetListItemType(source.List)
+                                               grid.DataSource = Nothing
+                                               grid.DataSource = source
+                                           End Sub
+            AddHandler grid.CellFormatting, Sub(sender, e)
+                                                Dim column As DataGridViewComboBoxColumn = TryCast(grid.Columns(e.ColumnIndex), DataGridViewComboBoxColumn)
+                                                Dim item As Object = If(column Is Nothing, Nothing, ListItem(column, column.ValueMember, e.Value))
+                                                If item Is Nothing Then Return
+                                                e.Value = ItemValue(item, column.DisplayMember)
+                                                e.FormattingApplied = True
+                                            End Sub
+            AddHandler grid.EditingControlShowing, Sub(sender, e)
+                                                       Dim editor As ComboBox = TryCast(e.Control, ComboBox)
+                                                       Dim column As DataGridViewComboBoxColumn = TryCast(grid.CurrentCell.OwningColumn, DataGridViewComboBoxColumn)
+                                                       If editor Is Nothing OrElse column Is Nothing OrElse column.DataSource Is Nothing Then Return
+                                                       ' Unbound, the list may start with no item selected.
+                                                       editor.DataSource = Nothing
+                                                       editor.DisplayMember = column.DisplayMember
+                                                       editor.Items.AddRange(CType(ListBindingHelper.GetList(column.DataSource), Collections.IList).Cast(Of Object)().ToArray())
+                                                       editor.SelectedItem = ListItem(column, column.ValueMember, grid.CurrentCell.Value)
+                                                   End Sub
+            AddHandler grid.CellValueChanged, Sub(sender, e)
+                                                  If e.ColumnIndex < 0 OrElse e.RowIndex < 0 Then Return
+                                                  Dim column As DataGridViewComboBoxColumn = TryCast(grid.Columns(e.ColumnIndex), DataGridViewComboBoxColumn)
+                                                  Dim cell As DataGridViewCell = grid(e.ColumnIndex, e.RowIndex)
+                                                  Dim item As Object = If(column Is Nothing, Nothing, ListItem(column, column.DisplayMember, cell.Value))
+                                                  If item IsNot Nothing AndAlso Not Equals(cell.Value, ItemValue(item, column.ValueMember)) Then cell.Value = ItemValue(item, column.ValueMember)
+                                              End Sub
+        Next
+    End Sub
+
+    ''' <summary>The item of a combo box column's list whose member holds the value.</summary>
+    Private Shared Function ListItem(ByVal column As DataGridViewComboBoxColumn, ByVal member As String, ByVal value As Object) As Object
+        If value Is Nothing OrElse column.DataSource Is Nothing Then Return Nothing
+        Return CType(ListBindingHelper.GetList(column.DataSource), Collections.IList).Cast(Of Object)().FirstOrDefault(Function(item) Equals(ItemValue(item, member), value))
+    End Function
+
+    Private Shared Function ItemValue(ByVal item As Object, ByVal member As String) As Object
+        Return TypeDescriptor.GetProperties(item)(member).GetValue(item)
+    End Function
 
     Private Function Publish(ByVal topic As String) As Boolean
         Dim e As New EventArgs(Of Boolean)(True)

@@ -93,6 +93,30 @@ Friend Class ShellRun
         Return Nothing
     End Function
 
+    ''' <summary>
+    ''' Types into a grid cell of the current row and leaves it: a combo cell picks the item with that
+    ''' text, a check box cell takes True or False.
+    ''' </summary>
+    Public Shared Sub Cell(ByVal grid As DataGridView, ByVal column As Integer, ByVal text As String)
+        grid.CurrentCell = grid(column, grid.CurrentRow.Index)
+        grid.BeginEdit(True)
+        Dim combo As ComboBox = TryCast(grid.EditingControl, ComboBox)
+        If combo IsNot Nothing Then
+            combo.SelectedIndex = combo.FindStringExact(text)
+        ElseIf grid.EditingControl IsNot Nothing Then
+            grid.EditingControl.Text = text
+        Else
+            CType(grid.CurrentCell, IDataGridViewEditingCell).EditingCellFormattedValue = CBool(text)
+            grid.NotifyCurrentCellDirty(True)
+        End If
+        grid.EndEdit()
+    End Sub
+
+    ''' <summary>What a grid row shows, cell by cell.</summary>
+    Public Shared Function Shown(ByVal grid As DataGridView, ByVal row As Integer) As String()
+        Return grid.Rows(row).Cells.Cast(Of DataGridViewCell)().Where(Function(c) c.Visible AndAlso c.ColumnIndex > 0).Select(Function(c) Convert.ToString(c.FormattedValue)).ToArray()
+    End Function
+
     ''' <summary>Types into a bound text box and leaves it.</summary>
     Public Shared Sub Enter(ByVal box As Control, ByVal text As String)
         box.Text = text
@@ -177,6 +201,9 @@ Public Class JobTests
             Assert.Equal("12", shown())
             Ctl(Of RadioButton)(view, "rdoReceivedNotVerified").PerformClick()
             Assert.Equal("34", shown())
+            Dim grid = Ctl(Of DataGridView)(view, "grdReceivingDetails")
+            Assert.Equal({"5077000000030012", "10", "5077000000030103", "True", "", ""}, ShellRun.Shown(grid, 0))
+            Assert.Equal({"5077000000030111", "2", "5077000000030129", "False", "Damaged", "Water damage in transit"}, ShellRun.Shown(grid, 1))
             Ctl(Of RadioButton)(view, "rdoReceivedAndVerified").PerformClick()
             Assert.Equal("56789", shown())
             Ctl(Of RadioButton)(view, "rdoShippedNotReceived").PerformClick()
@@ -191,22 +218,25 @@ Public Class JobTests
             Dim view = s.Open("Shipment Receiving")
             ShellRun.Find(Of Button)(view, "&Edit").PerformClick()
             Assert.Contains("Total Quantity in receiving details must equal Quantity Shipped.", s.Messages)
-            Dim details = Ctl(Of BindingSource)(view, "bsShipmentDetail")
-            Dim received = CType(details.AddNew(), cEBTStockStateShipmentDetail)
-            received.BeginCardNumber = "5077000000010014"
-            received.Quantity = 7
-            received.ReceivedIn = True
-            Assert.Contains("Total Quantity in receiving details must equal Quantity Shipped.", s.Messages)
-            Dim damaged = CType(details.AddNew(), cEBTStockStateShipmentDetail)
-            damaged.BeginCardNumber = "5077000000010089"
-            damaged.Quantity = 3
-            damaged.NotReceivedReasonCd = "DAMG"
+            Dim grid = Ctl(Of DataGridView)(view, "grdReceivingDetails")
+            Dim addRow = Ctl(Of Button)(view, "btnAddRow")
+            addRow.PerformClick()
+            ShellRun.Cell(grid, 1, "5077000000010014")
+            ShellRun.Cell(grid, 2, "7")
+            ShellRun.Cell(grid, 4, "True")
+            Assert.Equal({"Total Quantity in receiving details must equal Quantity Shipped."}, s.Messages)
+            addRow.PerformClick()
+            ShellRun.Cell(grid, 1, "5077000000010089")
+            ShellRun.Cell(grid, 2, "3")
+            Assert.Contains("Not Received Reason is required.", s.Messages)
+            ShellRun.Cell(grid, 5, "Damaged")
             Assert.Empty(s.Messages)
+            Assert.Equal({"5077000000010089", "3", "5077000000010105", "False", "Damaged", ""}, ShellRun.Shown(grid, 1))
             s.Save()
             Dim shipment = s.Stored().Shipments.Single(Function(x) x.ID = New Guid("50000000-0000-0000-0000-000000000001"))
             Assert.True(shipment.ReceivedDt.HasValue)
             Assert.Equal(New Guid("5f000000-0000-0000-0000-000000000001"), shipment.UpdateStfpID)
-            Assert.Equal(2, shipment.EBTStockStateShipmentDetailList.Length)
+            Assert.Equal({Nothing, "DAMG"}, shipment.EBTStockStateShipmentDetailList.Select(Function(d) d.NotReceivedReasonCd).ToArray())
             Assert.Equal(2, Card(s, 5077000000010071D).EBTCardTransactionList.Length)
             Assert.Equal("RECV", LastType(s, 5077000000010014D))
             Assert.Equal("RECV", LastType(s, 5077000000010071D))
@@ -222,6 +252,7 @@ Public Class JobTests
             Ctl(Of RadioButton)(view, "rdoReceivedNotVerified").PerformClick()
             Dim verify = Ctl(Of Button)(view, "btnVerify")
             Assert.True(verify.Enabled)
+            Assert.Empty(view.Controls.Cast(Of Control)().Where(Function(c) c IsNot verify AndAlso c.Bounds.IntersectsWith(verify.Bounds)))
             verify.PerformClick()
             s.Save()
             Dim stored = s.Stored()
@@ -242,16 +273,19 @@ Public Class JobTests
         Using s As New ShellRun(pan:="5077000000010014")
             Dim view = s.Open("Shipment Receiving")
             ShellRun.Find(Of Button)(view, "&Edit").PerformClick()
-            Dim detail = CType(Ctl(Of BindingSource)(view, "bsShipmentDetail").AddNew(), cEBTStockStateShipmentDetail)
-            ShellRun.Raise(Ctl(Of DataGridView)(view, "grdReceivingDetails"), "OnCellContentClick", New DataGridViewCellEventArgs(0, 0))
-            Assert.Equal("5077000000010014", detail.BeginCardNumber)
+            Ctl(Of Button)(view, "btnAddRow").PerformClick()
+            Dim grid = Ctl(Of DataGridView)(view, "grdReceivingDetails")
+            grid.CurrentCell = grid(0, 0)
+            ShellRun.Raise(grid, "OnCellContentClick", New DataGridViewCellEventArgs(0, 0))
+            Assert.Equal("5077000000010014", grid(1, 0).FormattedValue)
         End Using
         Using s As New ShellRun(pan:="5077000000010014")
             Dim adjustments = s.Open("Adjustments")
-            Dim adjustment = CType(Ctl(Of BindingSource)(adjustments, "bsAdjustments").AddNew(), cEBTStockLocalAdjustment)
+            Ctl(Of Button)(adjustments, "btnAddRow").PerformClick()
             Dim grid = Ctl(Of DataGridView)(adjustments, "grdInventoryAdjustment")
+            grid.CurrentCell = grid(0, grid.CurrentRow.Index)
             ShellRun.Raise(grid, "OnCellContentClick", New DataGridViewCellEventArgs(0, grid.CurrentRow.Index))
-            Assert.Equal("5077000000010014", adjustment.BeginCardNumber)
+            Assert.Equal("5077000000010014", grid(1, grid.CurrentRow.Index).FormattedValue)
         End Using
     End Sub
 
@@ -262,6 +296,7 @@ Public Class JobTests
             Dim picker = Ctl(Of ComboBox)(view, "cboLocalAgency")
             Dim names = CType(picker.DataSource, IEnumerable(Of cClinicList)).Select(Function(c) c.Name).ToArray()
             Assert.Equal(7, names.Length)
+            Assert.Equal("", picker.GetItemText(picker.Items(0)))
             Assert.Equal("11 Northside WIC Agency", names(1))
             Assert.Equal("11 Northside WIC Agency / 1 Maple Street Clinic", names(2))
             Dim recent = Function() CType(P(view).Data.cFilteredAdjustmentList, IEnumerable(Of cEBTStockLocalAdjustment)).Select(Function(a) a.AdjustmentReasonCd).ToArray()
@@ -286,29 +321,34 @@ Public Class JobTests
             Assert.Equal({"LA / Clinic is required."}, s.Messages)
             picker.SelectedIndex = 2
             ShellRun.Raise(picker, "OnSelectionChangeCommitted", EventArgs.Empty)
-            Dim row = CType(Ctl(Of BindingSource)(view, "bsAdjustments").AddNew(), cEBTStockLocalAdjustment)
-            row.AdjustmentReasonCd = "DAMG"
-            row.Quantity = 1
+            Dim grid = Ctl(Of DataGridView)(view, "grdInventoryAdjustment")
+            Dim addRow = Ctl(Of Button)(view, "btnAddRow")
+            addRow.PerformClick()
+            ShellRun.Cell(grid, 2, "1")
+            ShellRun.Cell(grid, 5, "Stolen")
             Dim check = Sub(cardNr As String, text As String)
-                            row.BeginCardNumber = cardNr
+                            ShellRun.Cell(grid, 1, cardNr)
                             Assert.Contains(s.Messages, Function(m) m.Contains(text))
                         End Sub
             check("5077000000090016", "are not in the inventory")
             check("5077000000070091", "have already been issued")
-            row.AdjustmentReasonCd = "RADD"
+            ShellRun.Cell(grid, 5, "Re-added to inventory")
             check("5077000000030012", "does not fit the last transaction")
-            row.AdjustmentReasonCd = "DAMG"
-            row.Quantity = 2
+            ShellRun.Cell(grid, 5, "Stolen")
+            ShellRun.Cell(grid, 2, "2")
             Assert.Empty(s.Messages)
-            Dim other = CType(Ctl(Of BindingSource)(view, "bsAdjustments").AddNew(), cEBTStockLocalAdjustment)
-            other.AdjustmentReasonCd = "DAMG"
-            other.Quantity = 1
-            other.BeginCardNumber = "5077000000030020"
+            Assert.Equal("Stolen", grid(5, grid.CurrentRow.Index).FormattedValue)
+            addRow.PerformClick()
+            ShellRun.Cell(grid, 1, "5077000000030020")
+            ShellRun.Cell(grid, 2, "1")
+            ShellRun.Cell(grid, 5, "Damaged")
             Assert.Contains(s.Messages, Function(m) m.Contains("overlaps another Adjustment"))
-            other.BeginCardNumber = "5077000000030038"
+            ShellRun.Cell(grid, 1, "5077000000030038")
             Assert.Empty(s.Messages)
             s.Save()
-            Assert.Equal("DAMG", LastType(s, 5077000000030012D))
+            Assert.Equal({"STOL", "DAMG"}, s.Stored().Adjustments.Skip(7).Select(Function(a) a.AdjustmentReasonCd).ToArray())
+            Assert.Equal("STOL", LastType(s, 5077000000030012D))
+            Assert.Equal("STOL", LastType(s, 5077000000030020D))
             Assert.Equal("DAMG", LastType(s, 5077000000030038D))
             Assert.Equal("RECV", LastType(s, 5077000000030046D))
             Dim summary = s.Open("Summary")

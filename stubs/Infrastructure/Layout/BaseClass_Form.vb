@@ -25,6 +25,16 @@ Namespace TALMEBEX.Infrastructure.Layout
             ResumeLayout(False)
         End Sub
 
+        ''' <summary>The last-modified labels go below the view's lowest control, so that they cover none.</summary>
+        Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
+            MyBase.OnLoad(e)
+            Dim bottom As Integer = Controls.Cast(Of System.Windows.Forms.Control)().Where(Function(c) c IsNot lblmodifiedDate AndAlso c IsNot lblModifiedUser).Max(Function(c) c.Bottom)
+            For Each label As Label In {lblmodifiedDate, lblModifiedUser}
+                label.Anchor = AnchorStyles.Top Or AnchorStyles.Left
+                label.Top = bottom + 4
+            Next
+        End Sub
+
         ''' <summary>The view's title, shown at the top of the form.</summary>
         Public Property HeaderText() As String
             Get
