@@ -38,8 +38,11 @@ Public Class MainForm
         ' The views' 13-pixel labels fit Mono's default face only at this size.
         Font = New Font(Font.FontFamily, 7.5F)
 
-        Toolbar.Items.Add(New ToolStripButton("&Close", Nothing, Sub() CloseCurrentView()))
+        ' After Close no node is selected, so a click on the closed view's node opens it again.
+        Toolbar.Items.Add(New ToolStripButton("&Close", Nothing, Sub() If CloseCurrentView() Then Navigation.SelectedNode = Nothing))
         StatusBar.Items.Add(StatusLabel)
+        ' A presenter's system message goes with the messages it showed.
+        AddHandler StatusBar.ItemRemoved, Sub(sender, e) If e.Item.Name = "SystemMessage" Then Messages.Items.Clear()
         Body.Controls.AddRange(New Control() {Workspace, Navigation, Messages, Toolbar})
         Controls.AddRange(New Control() {Body, StatusBar})
 
@@ -48,7 +51,7 @@ Public Class MainForm
             moduleNode.Nodes.Add(viewName)
         Next
         moduleNode.Expand()
-        AddHandler Navigation.AfterSelect, Sub(sender, e) If e.Node.Parent IsNot Nothing Then ShowView(e.Node.Text)
+        AddHandler Navigation.AfterSelect, Sub(sender, e) If e.Node IsNot Nothing AndAlso e.Node.Parent IsNot Nothing Then ShowView(e.Node.Text)
 
         _workItem.Workspaces.Add(WorkspaceNames.MainWorkspace, Workspace)
         _workItem.UIExtensionSites.RegisterSite(UIExtensionSiteNames.MainToolbar, Toolbar)
@@ -72,6 +75,7 @@ Public Class MainForm
         view.ViewName = ModuleName & " - " & view.HeaderText
         ReportItemChanges(view)
         FollowLists(view)
+        StoreEmptyAsNothing(view)
         CurrentView = view
         _workItem.Workspaces(WorkspaceNames.MainWorkspace).Show(view)
         Return True
@@ -87,14 +91,20 @@ Public Class MainForm
 
     ''' <summary>
     ''' .NET's BindingSource reports a property change of its current item as ItemChanged, and the
-    ''' views validate on it; Mono's does not, so the shell adds it to the views it shows.
+    ''' views validate on it, and .NET's bindings of that property show the new value; Mono's do
+    ''' neither, so the shell adds both to the views it shows.
     ''' </summary>
     Private Shared Sub ReportItemChanges(ByVal view As Form)
         For Each field As FieldInfo In view.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic)
             Dim source As BindingSource = TryCast(field.GetValue(view), BindingSource)
             If source Is Nothing Then Continue For
             Dim current As INotifyPropertyChanged = Nothing
-            Dim changed As PropertyChangedEventHandler = Sub(sender, e) source.ResetCurrentItem()
+            Dim changed As PropertyChangedEventHandler = Sub(sender, e)
+                                                             For Each binding As Binding In source.CurrencyManager.Bindings
+                                                                 If binding.BindingMemberInfo.BindingField = e.PropertyName Then binding.ReadValue()
+                                                             Next
+                                                             source.ResetCurrentItem()
+                                                         End Sub
             Dim follow As EventHandler = Sub(sender, e)
                                              If current IsNot Nothing Then RemoveHandler current.PropertyChanged, changed
                                              current = If(source.Position < 0 OrElse source.Position >= source.Count, Nothing, TryCast(source.Current, INotifyPropertyChanged))
@@ -102,6 +112,19 @@ Public Class MainForm
                                          End Sub
             AddHandler source.PositionChanged, follow
             AddHandler source.ListChanged, Sub(sender, e) follow(sender, e)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' .NET stores an emptied control's value into a Nullable property as Nothing; Mono stores its
+    ''' DataSourceNullValue, DBNull, which the property refuses, so the control never validates.
+    ''' </summary>
+    Private Shared Sub StoreEmptyAsNothing(ByVal parent As Control)
+        For Each child As Control In parent.Controls
+            For Each binding As Binding In child.DataBindings
+                binding.DataSourceNullValue = Nothing
+            Next
+            StoreEmptyAsNothing(child)
         Next
     End Sub
 

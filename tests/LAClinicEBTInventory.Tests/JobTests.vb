@@ -190,6 +190,18 @@ Public Class JobTests
             Assert.Equal(35, saved.ReplenishmentQty)
             Assert.Equal(12, saved.OrderQty)
             Assert.Equal(Date.Today, saved.OrderDate.Value.ToLocalTime().Date)
+            Pick(view, 3)
+            ShellRun.Find(Of Button)(view, "&Edit").PerformClick()
+            Dim onOrder = Ctl(Of TextBox)(view, "txtCurrentOnOrder")
+            onOrder.Focus()
+            onOrder.Text = ""
+            view.SelectNextControl(onOrder, True, True, True, True)
+            Dim row = CType(Ctl(Of BindingSource)(view, "bsSummary").Current, cEBTStockLocalThreshold)
+            Assert.Equal({Nothing, Nothing, "", ""}, New Object() {row.OrderQty, row.OrderDate, onOrder.Text, picker.Text.Trim()})
+            s.Save()
+            saved = s.Stored().Thresholds.Single(Function(t) t.ID = New Guid("70000000-0000-0000-0000-000000000004"))
+            Assert.Equal({Nothing, Nothing}, New Object() {saved.OrderQty, saved.OrderDate})
+            Assert.True(s.Main.Navigation.Focus())
         End Using
     End Sub
 
@@ -376,21 +388,26 @@ Public Class JobTests
     <Fact>
     Public Sub Job10_StatusAndMessagesReachTheShell()
         Using s As New ShellRun()
-            Dim view = s.Open("Adjustments")
+            Dim node = s.Main.Navigation.Nodes(0).Nodes(2)
+            s.Main.Navigation.SelectedNode = node
+            Dim view = s.Main.CurrentView
             Assert.Equal("Getting LA/Clinic EBT Adjustments ...|True|False", s.StatusLog.First())
             Assert.Equal("Ready|False|True", s.StatusLog.Last())
             Assert.Equal("Ready", s.Main.StatusLabel.Text)
             Assert.True(s.Main.Body.Enabled)
             Dim picker = Ctl(Of ComboBox)(view, "cboLocalAgency")
-            picker.SelectedIndex = 0
-            ShellRun.Raise(picker, "OnSelectionChangeCommitted", EventArgs.Empty)
-            Assert.Equal({"LA / Clinic is required."}, s.Messages)
             picker.SelectedIndex = 1
             ShellRun.Raise(picker, "OnSelectionChangeCommitted", EventArgs.Empty)
             Assert.Empty(s.Messages)
-            Assert.True(s.Main.CloseCurrentView())
+            picker.SelectedIndex = 0
+            ShellRun.Raise(picker, "OnSelectionChangeCommitted", EventArgs.Empty)
+            Assert.Equal({"LA / Clinic is required."}, s.Messages)
+            s.Main.Toolbar.Items(0).PerformClick()
             Assert.Null(s.Main.CurrentView)
             Assert.Null(s.Main.Toolbar.Items("Save"))
+            Assert.Empty(s.Messages)
+            s.Main.Navigation.SelectedNode = node
+            Assert.Equal("LA/Clinic EBT Card Inventory - Adjustments", s.Main.CurrentView.ViewName)
         End Using
     End Sub
 

@@ -129,6 +129,8 @@ Namespace TALMEBEX.Infrastructure.Control
 
         Private Sub ShowFormat()
             MyBase.CustomFormat = If(_empty, " ", _format)
+            ' Mono's picker does not repaint for a new format.
+            Invalidate()
         End Sub
 
         Private Sub OnDateEntered()
@@ -145,10 +147,9 @@ Namespace TALMEBEX.Infrastructure.Control
             MyBase.OnValueChanged(eventargs)
         End Sub
 
-        Protected Overrides Sub OnCloseUp(ByVal eventargs As System.EventArgs)
-            ' Closing the calendar of an empty picker takes the date it shows.
+        ''' <summary>Opening the calendar of an empty picker takes the date it shows (Mono raises no CloseUp).</summary>
+        Private Sub TakeShownDate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DropDown
             If _empty Then OnDateEntered()
-            MyBase.OnCloseUp(eventargs)
         End Sub
 
         Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
