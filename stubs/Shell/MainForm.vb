@@ -151,7 +151,7 @@ Public Class MainForm
                                                grid.DataSource = source
                                            End Sub
             AddHandler grid.CellFormatting, Sub(sender, e)
-                                                Dim column As DataGridViewComboBoxColumn = TryCast(grid.Columns(e.ColumnIndex), DataGridViewComboBoxColumn)
+                                                Dim column As DataGridViewComboBoxColumn = If(e.ColumnIndex < 0, Nothing, TryCast(grid.Columns(e.ColumnIndex), DataGridViewComboBoxColumn))
                                                 Dim item As Object = If(column Is Nothing, Nothing, ListItem(column, column.ValueMember, e.Value))
                                                 If item Is Nothing Then Return
                                                 e.Value = ItemValue(item, column.DisplayMember)
