@@ -129,7 +129,8 @@ Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' .NET's grid binds its columns again when its list gets items of another kind, its combo box
+    ''' .NET's grid binds its columns again when its list gets items of another kind (a new data
+    ''' source or member of its BindingSource, or another current item of a parent list), its combo box
     ''' cells show the DisplayMember and store the ValueMember, and a combo box shows an item whose
     ''' DisplayMember is empty as blank; Mono's do none of these, so the shell adds them to the views it shows.
     ''' </summary>
@@ -145,8 +146,9 @@ Public Class MainForm
             If source Is Nothing Then Continue For
             Dim boundTo As Type = ListBindingHelper.GetListItemType(source.List)
             AddHandler source.ListChanged, Sub(sender, e)
-                                               If e.ListChangedType <> ListChangedType.Reset OrElse ListBindingHelper.GetListItemType(source.List) Is boundTo Then Return
-                                               boundTo = ListBindingHelper.GetListItemType(source.List)
+                                               Dim itemType As Type = ListBindingHelper.GetListItemType(source.List)
+                                               If e.ListChangedType <> ListChangedType.Reset OrElse itemType Is boundTo Then Return
+                                               boundTo = itemType
                                                grid.DataSource = Nothing
                                                grid.DataSource = source
                                            End Sub
@@ -164,7 +166,7 @@ Public Class MainForm
                                                        ' Unbound, the list may start with no item selected.
                                                        editor.DataSource = Nothing
                                                        editor.DisplayMember = column.DisplayMember
-                                                       editor.Items.AddRange(CType(ListBindingHelper.GetList(column.DataSource), Collections.IList).Cast(Of Object)().ToArray())
+                                                       editor.Items.AddRange(ListItems(column).ToArray())
                                                        editor.SelectedItem = ListItem(column, column.ValueMember, grid.CurrentCell.Value)
                                                    End Sub
             AddHandler grid.CellValueChanged, Sub(sender, e)
@@ -177,10 +179,15 @@ Public Class MainForm
         Next
     End Sub
 
+    ''' <summary>The items of a combo box column's list.</summary>
+    Private Shared Function ListItems(ByVal column As DataGridViewComboBoxColumn) As IEnumerable(Of Object)
+        Return CType(ListBindingHelper.GetList(column.DataSource), Collections.IList).Cast(Of Object)()
+    End Function
+
     ''' <summary>The item of a combo box column's list whose member holds the value.</summary>
     Private Shared Function ListItem(ByVal column As DataGridViewComboBoxColumn, ByVal member As String, ByVal value As Object) As Object
         If value Is Nothing OrElse column.DataSource Is Nothing Then Return Nothing
-        Return CType(ListBindingHelper.GetList(column.DataSource), Collections.IList).Cast(Of Object)().FirstOrDefault(Function(item) Equals(ItemValue(item, member), value))
+        Return ListItems(column).FirstOrDefault(Function(item) Equals(ItemValue(item, member), value))
     End Function
 
     Private Shared Function ItemValue(ByVal item As Object, ByVal member As String) As Object

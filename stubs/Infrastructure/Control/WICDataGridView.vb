@@ -27,13 +27,6 @@ Namespace TALMEBEX.Infrastructure.Control
             _source = TryCast(DataSource, BindingSource)
         End Sub
 
-        ''' <summary>Binds again when the BindingSource gets its list, so the columns find their properties (Mono keeps the old ones).</summary>
-        Private Sub Source_DataSourceChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles _source.DataSourceChanged, _source.DataMemberChanged
-            Dim source As BindingSource = _source
-            DataSource = Nothing
-            DataSource = source
-        End Sub
-
         Private Sub Source_AddingNew(ByVal sender As Object, ByVal e As AddingNewEventArgs) Handles _source.AddingNew
             _addingNew = True
         End Sub
