@@ -91,8 +91,9 @@ Public Class MainForm
 
     ''' <summary>
     ''' .NET's BindingSource reports a property change of its current item as ItemChanged, and the
-    ''' views validate on it, and .NET's bindings of that property show the new value; Mono's do
-    ''' neither, so the shell adds both to the views it shows.
+    ''' views validate on it, .NET's bindings of that property show the new value, and with no current
+    ''' item .NET's bindings empty their controls; Mono's do none of these, so the shell adds them to
+    ''' the views it shows.
     ''' </summary>
     Private Shared Sub ReportItemChanges(ByVal view As Form)
         For Each field As FieldInfo In view.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic)
@@ -107,8 +108,13 @@ Public Class MainForm
                                                          End Sub
             Dim follow As EventHandler = Sub(sender, e)
                                              If current IsNot Nothing Then RemoveHandler current.PropertyChanged, changed
-                                             current = If(source.Position < 0 OrElse source.Position >= source.Count, Nothing, TryCast(source.Current, INotifyPropertyChanged))
+                                             Dim hasCurrent As Boolean = source.Position >= 0 AndAlso source.Position < source.Count
+                                             current = If(hasCurrent, TryCast(source.Current, INotifyPropertyChanged), Nothing)
                                              If current IsNot Nothing Then AddHandler current.PropertyChanged, changed
+                                             If hasCurrent Then Return
+                                             For Each binding As Binding In source.CurrencyManager.Bindings
+                                                 TypeDescriptor.GetProperties(binding.Control)(binding.PropertyName).SetValue(binding.Control, Nothing)
+                                             Next
                                          End Sub
             AddHandler source.PositionChanged, follow
             AddHandler source.ListChanged, Sub(sender, e) follow(sender, e)

@@ -21,6 +21,12 @@ Public Class WorkspacePanel
         Controls.Add(view)
         _activeSmartPart = smartPart
         view.Show()
+        ' Mono stacks a view's windows as it shows them, each below the one before, but skips an empty,
+        ' unmapped label, so the controls after it end above the earlier ones; a filter then lay under
+        ' the panel behind it. Raising each control, last first, restores the designer's order.
+        For Each child As Control In view.Controls.Cast(Of Control)().Reverse().ToArray()
+            child.BringToFront()
+        Next
     End Sub
 
     Private Sub CloseSmartPart(ByVal smartPart As Object) Implements IWorkspace.Close

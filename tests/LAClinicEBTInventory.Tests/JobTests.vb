@@ -208,9 +208,13 @@ Public Class JobTests
     <Fact>
     Public Sub Job03_ShipmentFiltersListTheirShipments()
         Using s As New ShellRun()
+            ' 12/01 is received: the agency's shipment of 12/05 is the only one not received.
+            Dim stored = s.Stored()
+            stored.Shipments.RemoveAll(Function(x) x.ID = New Guid("50000000-0000-0000-0000-000000000001"))
+            stored.Write(s.DataFile)
             Dim view = s.Open("Shipment Receiving")
             Dim shown = Function() CType(P(view).Data.cFilteredShipmentList, IEnumerable(Of cEBTStockStateShipment)).Select(Function(x) x.ID.ToString().Last()).ToArray()
-            Assert.Equal("12", shown())
+            Assert.Equal("2", shown())
             Ctl(Of RadioButton)(view, "rdoReceivedNotVerified").PerformClick()
             Assert.Equal("34", shown())
             Dim grid = Ctl(Of DataGridView)(view, "grdReceivingDetails")
@@ -219,8 +223,18 @@ Public Class JobTests
             Ctl(Of RadioButton)(view, "rdoReceivedAndVerified").PerformClick()
             Assert.Equal("56789", shown())
             Ctl(Of RadioButton)(view, "rdoShippedNotReceived").PerformClick()
-            Assert.Equal("12", shown())
-            Assert.Equal("11 Northside WIC Agency", Ctl(Of Label)(view, "lblLocalAgencyValue").Text)
+            Assert.Equal("2", shown())
+            Dim fields = {"lblShipmentBeginCardValue", "lblQtyShippedValue", "lblLocalAgencyValue", "lblUpdatedByValue", "dtmReceivedDate"}
+            Dim fieldTexts = Function() fields.Select(Function(name) Ctl(Of Control)(view, name).Text.Trim()).ToArray()
+            Assert.Equal({"50770000-0002001-3", "8", "22 Southern Counties WIC", "", ""}, fieldTexts())
+            ShellRun.Find(Of Button)(view, "&Edit").PerformClick()
+            Ctl(Of Button)(view, "btnAddRow").PerformClick()
+            ShellRun.Cell(grid, 1, "5077000000020013")
+            ShellRun.Cell(grid, 2, "8")
+            ShellRun.Cell(grid, 4, "True")
+            s.Save()
+            Assert.Empty(shown())
+            Assert.Equal({"", "", "", "", ""}, fieldTexts())
         End Using
     End Sub
 
