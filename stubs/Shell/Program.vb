@@ -9,6 +9,13 @@ Public Module Program
     <STAThread()> _
     Public Sub Main()
         Application.EnableVisualStyles()
+        ' As .NET Framework does when no handler is attached: show the error and go on, or end the program on Abort.
+        AddHandler Application.ThreadException,
+            Sub(sender, e)
+                Using dialog As New ThreadExceptionDialog(e.Exception)
+                    If dialog.ShowDialog() = DialogResult.Abort Then Environment.Exit(0)
+                End Using
+            End Sub
         Dim mainWindow As New MainForm(CreateRootWorkItem())
         AddHandler mainWindow.Shown, Sub() mainWindow.Navigation.SelectedNode = mainWindow.Navigation.Nodes(0).Nodes(0)
         Application.Run(mainWindow)
