@@ -555,7 +555,7 @@ Public Class LAClinicEBTAdjustmentsPresenter
                 'determine if card is already in EBT inventory using the new adjustment's LA_ID and Clinic_ID
                 If adjItem.Cln_ID IsNot Nothing Then
                     'only check for card assignment
-                    cardReadOnly = _LAClinicEBTDatasetEntity.cEBTCardReadOnlyList.FirstOrDefault(Function(item) item.CardNr = seqCardNr AndAlso item.LA_ID.Value.Equals(adjItem.LA_ID) AndAlso item.Cln_ID.Value.Equals(adjItem.Cln_ID))
+                    cardReadOnly = _LAClinicEBTDatasetEntity.cEBTCardReadOnlyList.FirstOrDefault(Function(item) item.CardNr = seqCardNr AndAlso item.LA_ID.Value.Equals(adjItem.LA_ID) AndAlso item.Cln_ID.Equals(adjItem.Cln_ID))
                     ' This flag is True exactly when the lookup was clinic-scoped, and that is
                     ' what keeps result 1 from being set in the received branch below.
                     cardPopulatedFromAdjustment = True  'fixed bug during IAT 5 testing, card found in adjustment will always be added to adjusted inventory
@@ -1150,38 +1150,41 @@ Public Class LAClinicEBTAdjustmentsPresenter
             Application.DoEvents()
             View.SetCursor(Cursors.WaitCursor)
 
-            ' When the flag is set, CheckAndSave has already run UpdateEBTCard, so it is not run
-            ' twice.
-            If (Not _laClinicEBTSelected) Then
-                Me.UpdateEBTCard()
-            End If
+            Try
+                ' When the flag is set, CheckAndSave has already run UpdateEBTCard, so it is not run
+                ' twice.
+                If (Not _laClinicEBTSelected) Then
+                    Me.UpdateEBTCard()
+                End If
 
-            If Me._LAClinicEBTDatasetEntity.CheckIfSaveNeeded Then
-                'Show message to Save...
-                RaiseEvent ShowStatusMessage(Me, New EventArgs(Of String)("Saving LA/Clinic Adjustments and EBT Card Transactions ..."))
+                If Me._LAClinicEBTDatasetEntity.CheckIfSaveNeeded Then
+                    'Show message to Save...
+                    RaiseEvent ShowStatusMessage(Me, New EventArgs(Of String)("Saving LA/Clinic Adjustments and EBT Card Transactions ..."))
+                    Application.DoEvents()
+                    View.SetCursor(Cursors.WaitCursor)
+
+                    'call Operation Service to Save LAClinicEBTDatasetEntity..
+                    'First, remove all the read-only before save
+                    Me._LAClinicEBTDatasetEntity.cEBTCardReadOnlyList.Clear()
+                    Me._LAClinicEBTDatasetEntity.RemoveUnchanged()
+
+                    Dim ebtStockList As TALMEBEX.Services.Operations.BusinessObjects.LAClinicEBTStockDatasetEntity
+                    ebtStockList = Me._operationService.SaveLAClinicEBTStock(Me._translator.Translate(Of TALMEBEX.Services.Operations.BusinessObjects.LAClinicEBTStockDatasetEntity)(Me._LAClinicEBTDatasetEntity))
+                    'Translate the returned BO to CSBE.cLAClinicEBTDatasetEntity
+                    Me._LAClinicEBTDatasetEntity = Me._translator.Translate(Of cLAClinicEBTStockDatasetEntity)(ebtStockList)
+                    _laClinicEBTSelected = False
+
+                    'DR526
+                    View.refreshBindData()
+                    'The save was successful.
+                    saveSucceeded = True
+                End If
+
+            Finally
+                RaiseEvent ShowStatusMessageWithLock(Me, New EventArgs(Of String, Boolean)("Ready", False))
                 Application.DoEvents()
-                View.SetCursor(Cursors.WaitCursor)
-
-                'call Operation Service to Save LAClinicEBTDatasetEntity..
-                'First, remove all the read-only before save
-                Me._LAClinicEBTDatasetEntity.cEBTCardReadOnlyList.Clear()
-                Me._LAClinicEBTDatasetEntity.RemoveUnchanged()
-
-                Dim ebtStockList As TALMEBEX.Services.Operations.BusinessObjects.LAClinicEBTStockDatasetEntity
-                ebtStockList = Me._operationService.SaveLAClinicEBTStock(Me._translator.Translate(Of TALMEBEX.Services.Operations.BusinessObjects.LAClinicEBTStockDatasetEntity)(Me._LAClinicEBTDatasetEntity))
-                'Translate the returned BO to CSBE.cLAClinicEBTDatasetEntity
-                Me._LAClinicEBTDatasetEntity = Me._translator.Translate(Of cLAClinicEBTStockDatasetEntity)(ebtStockList)
-                _laClinicEBTSelected = False
-
-                'DR526
-                View.refreshBindData()
-                'The save was successful.
-                saveSucceeded = True
-            End If
-
-            RaiseEvent ShowStatusMessageWithLock(Me, New EventArgs(Of String, Boolean)("Ready", False))
-            Application.DoEvents()
-            View.SetCursor(Cursors.Default)
+                View.SetCursor(Cursors.Default)
+            End Try
         Else
             MessageBox.Show(_strErrorMsg.ToString, "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
             saveSucceeded = False

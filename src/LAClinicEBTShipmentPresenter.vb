@@ -907,47 +907,50 @@ Public Class LAClinicEBTShipmentPresenter
             Application.DoEvents()
             View.SetCursor(Cursors.WaitCursor)
 
-            ' When the node-selected flag is set, the card list is not rebuilt here. It is rebuilt
-            ' when CheckAndSave runs in that branch.
-            If Not _laClinicEBTSelected = True Then
-                UpdateEBTCardList()
-            End If
+            Try
+                ' When the node-selected flag is set, the card list is not rebuilt here. It is rebuilt
+                ' when CheckAndSave runs in that branch.
+                If Not _laClinicEBTSelected = True Then
+                    UpdateEBTCardList()
+                End If
 
-            If _LAClinicEBTDatasetEntity.CheckIfSaveNeeded Then
-                RaiseEvent ShowStatusMessage(Me, New TALMEBEX.Infrastructure.Interface.EventArgs(Of String)("Saving LA/Clinic Shipments and EBT Card Transactions..."))
+                If _LAClinicEBTDatasetEntity.CheckIfSaveNeeded Then
+                    RaiseEvent ShowStatusMessage(Me, New TALMEBEX.Infrastructure.Interface.EventArgs(Of String)("Saving LA/Clinic Shipments and EBT Card Transactions..."))
+                    Application.DoEvents()
+                    View.SetCursor(Cursors.WaitCursor)
+
+                    ' Clear the cEBTCardReadOnly list so they are not created on server
+                    _LAClinicEBTDatasetEntity.cEBTCardReadOnlyList.Clear()
+
+                    ' Verify dataset has all nested data and remove unchanged and not needed
+                    _LAClinicEBTDatasetEntity.RemoveUnchanged()
+
+                    ' The dataset is translated to the service type on the way out and translated back
+                    ' on return.
+                    Dim editItem As LAClinicEBTStockDatasetEntity = _
+                        _operationService.SaveLAClinicEBTStock(_translator.Translate(Of LAClinicEBTStockDatasetEntity)(_LAClinicEBTDatasetEntity))
+                    ' This media now has a valid Id number
+                    _LAClinicEBTDatasetEntity = _translator.Translate(Of cLAClinicEBTStockDatasetEntity)(editItem)
+
+                    ' Cleared because GetData appends. Without this, every shipment would appear twice
+                    ' after a save.
+                    If ShipmentList.Count > 0 Then ShipmentList.Clear()
+
+                    'Refresh the entire tree.
+                    GetData()
+
+                    result = True
+                End If
+
+                ' The grid is bound to the form Binding source. We need to refresh it otherwise row header
+                ' adorments and row changes are lost.
+                View.refreshBindData()
+                View.makeReadOnly(True)
+            Finally
+                RaiseEvent ShowStatusMessageWithLock(Me, New TALMEBEX.Infrastructure.Interface.EventArgs(Of String, Boolean)("Ready", False))
                 Application.DoEvents()
-                View.SetCursor(Cursors.WaitCursor)
-
-                ' Clear the cEBTCardReadOnly list so they are not created on server
-                _LAClinicEBTDatasetEntity.cEBTCardReadOnlyList.Clear()
-
-                ' Verify dataset has all nested data and remove unchanged and not needed
-                _LAClinicEBTDatasetEntity.RemoveUnchanged()
-
-                ' The dataset is translated to the service type on the way out and translated back
-                ' on return.
-                Dim editItem As LAClinicEBTStockDatasetEntity = _
-                    _operationService.SaveLAClinicEBTStock(_translator.Translate(Of LAClinicEBTStockDatasetEntity)(_LAClinicEBTDatasetEntity))
-                ' This media now has a valid Id number
-                _LAClinicEBTDatasetEntity = _translator.Translate(Of cLAClinicEBTStockDatasetEntity)(editItem)
-
-                ' Cleared because GetData appends. Without this, every shipment would appear twice
-                ' after a save.
-                If ShipmentList.Count > 0 Then ShipmentList.Clear()
-
-                'Refresh the entire tree.
-                GetData()
-
-                result = True
-            End If
-
-            ' The grid is bound to the form Binding source. We need to refresh it otherwise row header
-            ' adorments and row changes are lost.
-            View.refreshBindData()
-            View.makeReadOnly(True)
-            RaiseEvent ShowStatusMessageWithLock(Me, New TALMEBEX.Infrastructure.Interface.EventArgs(Of String, Boolean)("Ready", False))
-            Application.DoEvents()
-            View.SetCursor(Cursors.Default)
+                View.SetCursor(Cursors.Default)
+            End Try
         Else
             MessageBox.Show(_strErrorMsg.ToString, "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
             result = False

@@ -315,7 +315,6 @@ Public Class LAClinicEBTSummaryPresenter
             'these are cards that clinics have given to clients and need to be re-issued.
             For Each cardFilterItem As cEBTCardReadOnly In _LAClinicEBTDatasetEntity.cEBTCardReadOnlyList
                 If cardFilterItem.LA_ID IsNot Nothing AndAlso cardFilterItem.LA_ID = thresholdItem.LA_ID Then
-                    If cardFilterItem.Cln_ID IsNot Nothing AndAlso cardFilterItem.Cln_ID.Value <> thresholdItem.Cln_ID.Value Then Continue For
                     If Not String.IsNullOrEmpty(cardFilterItem.EBTTransactionTypeCd) Then
                         'Select clinic which are not in _clinicInvList and not added in the _clinicInvList.
                         If cardFilterItem.Cln_ID IsNot Nothing AndAlso cardFilterItem.Cln_ID <> Guid.Empty Then
@@ -412,40 +411,43 @@ Public Class LAClinicEBTSummaryPresenter
             Application.DoEvents()
             View.SetCursor(Cursors.WaitCursor)
 
-            ' The service is called only when something changed. If nothing changed, Save
-            ' still returns True.
-            If _LAClinicEBTDatasetEntity.CheckIfSaveNeeded Then
-                ' The read-only card list is emptied before sending. The entity is then
-                ' replaced by the one the service returns, and inventory is recalculated from
-                ' that returned data.
-                _LAClinicEBTDatasetEntity.cEBTCardReadOnlyList.Clear()
-                _LAClinicEBTDatasetEntity.RemoveUnchanged()
-                Dim dataSet As LAClinicEBTStockDatasetEntity = _operationService.SaveLAClinicEBTStock(_translator.Translate(Of LAClinicEBTStockDatasetEntity)(_LAClinicEBTDatasetEntity))
-                _LAClinicEBTDatasetEntity = _translator.Translate(Of cLAClinicEBTStockDatasetEntity)(dataSet)
-                RaiseEvent ShowStatusMessage(Me, New EventArgs(Of String)("Calculating LA/Clinic Inventory..."))
-                Application.DoEvents()
-                View.SetCursor(Cursors.WaitCursor)
-                GetData()
-                CalculateInventory()
-                If _LAClinicEBTDatasetEntity.cFilteredThresholdList.Count > 0 Then
-                    'Sort the data
-                    Dim sortedList As IEnumerable(Of cEBTStockLocalThreshold) = From item As cEBTStockLocalThreshold In _
-                                                                      _LAClinicEBTDatasetEntity.cFilteredThresholdList _
-                                                                     Order By item.FFLocalAgencyID, item.FFClinicID
-                    Dim newList As New ClientList(Of cEBTStockLocalThreshold)
-                    newList.AddRange(sortedList)
-                    _LAClinicEBTDatasetEntity.cFilteredThresholdList = newList
-                    newList = Nothing
-                    sortedList = Nothing
+            Try
+                ' The service is called only when something changed. If nothing changed, Save
+                ' still returns True.
+                If _LAClinicEBTDatasetEntity.CheckIfSaveNeeded Then
+                    ' The read-only card list is emptied before sending. The entity is then
+                    ' replaced by the one the service returns, and inventory is recalculated from
+                    ' that returned data.
+                    _LAClinicEBTDatasetEntity.cEBTCardReadOnlyList.Clear()
+                    _LAClinicEBTDatasetEntity.RemoveUnchanged()
+                    Dim dataSet As LAClinicEBTStockDatasetEntity = _operationService.SaveLAClinicEBTStock(_translator.Translate(Of LAClinicEBTStockDatasetEntity)(_LAClinicEBTDatasetEntity))
+                    _LAClinicEBTDatasetEntity = _translator.Translate(Of cLAClinicEBTStockDatasetEntity)(dataSet)
+                    RaiseEvent ShowStatusMessage(Me, New EventArgs(Of String)("Calculating LA/Clinic Inventory..."))
+                    Application.DoEvents()
+                    View.SetCursor(Cursors.WaitCursor)
+                    GetData()
+                    CalculateInventory()
+                    If _LAClinicEBTDatasetEntity.cFilteredThresholdList.Count > 0 Then
+                        'Sort the data
+                        Dim sortedList As IEnumerable(Of cEBTStockLocalThreshold) = From item As cEBTStockLocalThreshold In _
+                                                                          _LAClinicEBTDatasetEntity.cFilteredThresholdList _
+                                                                         Order By item.FFLocalAgencyID, item.FFClinicID
+                        Dim newList As New ClientList(Of cEBTStockLocalThreshold)
+                        newList.AddRange(sortedList)
+                        _LAClinicEBTDatasetEntity.cFilteredThresholdList = newList
+                        newList = Nothing
+                        sortedList = Nothing
+                    End If
+                    View.makeReadonly(True)
+                    View.refreshBindData()
+                    success = True
                 End If
-                View.makeReadonly(True)
-                View.refreshBindData()
-                success = True
-            End If
 
-            RaiseEvent ShowStatusMessageWithLock(Me, New EventArgs(Of String, Boolean)("Ready", False))
-            Application.DoEvents()
-            View.SetCursor(Cursors.Default)
+            Finally
+                RaiseEvent ShowStatusMessageWithLock(Me, New EventArgs(Of String, Boolean)("Ready", False))
+                Application.DoEvents()
+                View.SetCursor(Cursors.Default)
+            End Try
         Else
             MessageBox.Show(_strErrorMsg.ToString, "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
             success = False

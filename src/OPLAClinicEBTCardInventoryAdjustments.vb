@@ -72,9 +72,9 @@ Partial Public Class OPLAClinicEBTCardInventoryAdjustments
 
     Private Sub SetAccess()
 
-        ' Rights are applied only for entries after the first. At index 0 the buttons keep
-        ' whatever state they already had.
-        If cboLocalAgency.SelectedIndex <= 0 Then Return
+        ' Rights are applied to every entry with an agency. The blank entry (no LA_ID) leaves the
+        ' buttons in whatever state they already had.
+        If cboLocalAgency.SelectedIndex < 0 OrElse CType(cboLocalAgency.SelectedItem, cClinicList).LA_ID.Equals(Guid.Empty) Then Return
 
         Dim oAccess As Infrastructure.Interface.IUnitAccess = Nothing
         If cboLocalAgency.SelectedItem IsNot Nothing Then
@@ -123,8 +123,8 @@ Partial Public Class OPLAClinicEBTCardInventoryAdjustments
         colReason.ValueMember = "AssignedCd"
         colReason.DataSource = _presenter.NotReceivedReason.cCodeList
 
-        ' With more than one entry, the second entry is selected. Index 0 is treated separately in
-        ' SetAccess and FilterData.
+        ' With more than one entry, the second entry is selected. The blank entry at index 0 is
+        ' treated separately in SetAccess and FilterData.
         If oClinicList.Count > 1 Then
             cboLocalAgency.SelectedIndex = 1
         ElseIf oClinicList.Count = 1 Then
@@ -179,8 +179,8 @@ Partial Public Class OPLAClinicEBTCardInventoryAdjustments
             ' Column 1 is Begin PAN. Column 0 is the card-reader image column.
             grdInventoryAdjustment.CurrentCell = grdInventoryAdjustment(1, grdInventoryAdjustment.CurrentCell.RowIndex)
             grdInventoryAdjustment.BeginEdit(True)
+            btnRemoveRow.Enabled = True
         End If
-        btnRemoveRow.Enabled = True
         grdInventoryAdjustment.RowValid = _presenter.Validate(CType(bsAdjustments.List, ClientList(Of cEBTStockLocalAdjustment)))
 
     End Sub

@@ -89,6 +89,7 @@ Partial Public Class OPLAClinicEBTCardInventoryShipRec
                 _enableVerify = (Local.CanEdit)
             Else
                 _canEdit = False
+                _enableVerify = False
             End If
         End If
 
@@ -404,7 +405,7 @@ Partial Public Class OPLAClinicEBTCardInventoryShipRec
             If flag = rdoShippedNotReceived.Checked Then
                 For Each CurrentItem As cEBTStockStateShipment In _presenter.ShipmentList
                     If Not CurrentItem.ReceivedDt.HasValue OrElse CurrentItem.ReceivedDt.Value = DateTime.MinValue Then
-                        If CurrentItem.VerifyStfpID.Value = Guid.Empty Then
+                        If CurrentItem.VerifyStfpID.GetValueOrDefault() = Guid.Empty Then
                             _presenter.Data.cFilteredShipmentList.Add(CurrentItem)
                         End If
                     End If
@@ -412,13 +413,13 @@ Partial Public Class OPLAClinicEBTCardInventoryShipRec
             ElseIf flag = rdoReceivedAndVerified.Checked Then
                 For Each CurrentItem As cEBTStockStateShipment In _presenter.ShipmentList
                     If (CurrentItem.ReceivedDt.HasValue AndAlso CurrentItem.ReceivedDt.Value <> DateTime.MinValue) AndAlso (CurrentItem.VerifyStfpID.HasValue AndAlso CurrentItem.VerifyStfpID.Value <> Guid.Empty) Then
-                        If CurrentItem.UpdateStfpID.Value <> Guid.Empty Then _presenter.Data.cFilteredShipmentList.Add(CurrentItem)
+                        If CurrentItem.UpdateStfpID.GetValueOrDefault() <> Guid.Empty Then _presenter.Data.cFilteredShipmentList.Add(CurrentItem)
                     End If
                 Next
             ElseIf flag = rdoReceivedNotVerified.Checked Then
                 For Each CurrentItem As cEBTStockStateShipment In _presenter.ShipmentList
                     If (CurrentItem.ReceivedDt.HasValue AndAlso CurrentItem.ReceivedDt.Value <> DateTimeOffset.MinValue) Then
-                        If CurrentItem.UpdateStfpID.Value <> Guid.Empty AndAlso (Not CurrentItem.VerifyStfpID.HasValue OrElse _
+                        If CurrentItem.UpdateStfpID.GetValueOrDefault() <> Guid.Empty AndAlso (Not CurrentItem.VerifyStfpID.HasValue OrElse _
                             CurrentItem.VerifyStfpID.Value = Guid.Empty) Then
                             _presenter.Data.cFilteredShipmentList.Add(CurrentItem)
                         End If
@@ -437,7 +438,7 @@ Partial Public Class OPLAClinicEBTCardInventoryShipRec
     End Sub
 
     Private Sub setUpdatedBy()
-        If CurrentShippedItem.UpdateStfpID <> _presenter.stfpID Then
+        If Not CurrentShippedItem.UpdateStfpID.Equals(_presenter.stfpID) Then
             ' The updater is stamped only once a real received date exists, and only when it
             ' differs from the current user.
             If CurrentShippedItem.ReceivedDt.HasValue AndAlso CurrentShippedItem.ReceivedDt.Value > DateTimeOffset.MinValue Then

@@ -156,6 +156,11 @@ Public Class JobTests
     <Fact>
     Public Sub Job01_SummaryShowsOneRowPerUnitWithItsFigures()
         Using s As New ShellRun()
+            ' A card of agency 11 held in its satellite clinic, which is no inventory point, still
+            ' counts at the agency.
+            Dim stored = s.Stored()
+            stored.Cards.Single(Function(c) c.CardNr = 5077000000060027D).EBTCardTransactionList.Last().Cln_ID = New Guid("c0000000-0000-0000-0000-000000001103")
+            stored.Write(s.DataFile)
             Dim view = s.Open("Summary")
             Dim rows As List(Of cEBTStockLocalThreshold) = P(view).Data.cFilteredThresholdList
             Assert.Equal(6, rows.Count)
@@ -232,6 +237,15 @@ Public Class JobTests
             ShellRun.Cell(grid, 1, "5077000000020013")
             ShellRun.Cell(grid, 2, "8")
             ShellRun.Cell(grid, 4, "True")
+            ' The server fails the first save: the shell takes input again, and the next save goes through.
+            Dim kept = File.ReadAllText(s.DataFile)
+            File.Delete(s.DataFile)
+            Directory.CreateDirectory(s.DataFile)
+            Assert.ThrowsAny(Of Exception)(Sub() s.Save())
+            Dim afterFailure = {s.Main.StatusLabel.Text, CStr(s.Main.Body.Enabled)}
+            Directory.Delete(s.DataFile, True)
+            File.WriteAllText(s.DataFile, kept)
+            Assert.Equal({"Ready", "True"}, afterFailure)
             s.Save()
             Assert.Empty(shown())
             Assert.Equal({"", "", "", "", ""}, fieldTexts())
@@ -241,6 +255,12 @@ Public Class JobTests
     <Fact>
     Public Sub Job04_ReceivingWritesOneTransactionPerCard()
         Using s As New ShellRun()
+            ' Neither the updater nor the verifier of the shipment was ever set.
+            Dim stored = s.Stored()
+            Dim unset = stored.Shipments.Single(Function(x) x.ID = New Guid("50000000-0000-0000-0000-000000000001"))
+            unset.UpdateStfpID = Nothing
+            unset.VerifyStfpID = Nothing
+            stored.Write(s.DataFile)
             Dim view = s.Open("Shipment Receiving")
             ShellRun.Find(Of Button)(view, "&Edit").PerformClick()
             Assert.Contains("Total Quantity in receiving details must equal Quantity Shipped.", s.Messages)
@@ -340,6 +360,10 @@ Public Class JobTests
     <Fact>
     Public Sub Job08_AdjustmentsCheckTheCardsAndSave()
         Using s As New ShellRun()
+            ' This card of agency 11 is held at the agency with no clinic ID at all.
+            Dim stored = s.Stored()
+            stored.Cards.Single(Function(c) c.CardNr = 5077000000060035D).EBTCardTransactionList.Last().Cln_ID = Nothing
+            stored.Write(s.DataFile)
             Dim view = s.Open("Adjustments")
             Dim picker = Ctl(Of ComboBox)(view, "cboLocalAgency")
             picker.SelectedIndex = 0
@@ -358,6 +382,7 @@ Public Class JobTests
                         End Sub
             check("5077000000090016", "are not in the inventory")
             check("5077000000070091", "have already been issued")
+            check("5077000000060035", "are not in the inventory")
             ShellRun.Cell(grid, 5, "Re-added to inventory")
             check("5077000000030012", "does not fit the last transaction")
             ShellRun.Cell(grid, 5, "Stolen")
