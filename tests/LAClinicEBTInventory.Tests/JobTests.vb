@@ -51,6 +51,13 @@ Friend Class ShellRun
         Return DataStore.Read(DataFile)
     End Function
 
+    ''' <summary>Changes the data file before a view reads it.</summary>
+    Public Sub Change(ByVal edit As Action(Of DataStore))
+        Dim data = Stored()
+        edit(data)
+        data.Write(DataFile)
+    End Sub
+
     Public Sub Save()
         Main.Toolbar.Items("Save").PerformClick()
     End Sub
@@ -158,9 +165,7 @@ Public Class JobTests
         Using s As New ShellRun()
             ' A card of agency 11 held in its satellite clinic, which is no inventory point, still
             ' counts at the agency.
-            Dim stored = s.Stored()
-            stored.Cards.Single(Function(c) c.CardNr = 5077000000060027D).EBTCardTransactionList.Last().Cln_ID = New Guid("c0000000-0000-0000-0000-000000001103")
-            stored.Write(s.DataFile)
+            s.Change(Sub(d) d.Cards.Single(Function(c) c.CardNr = 5077000000060027D).EBTCardTransactionList.Last().Cln_ID = New Guid("c0000000-0000-0000-0000-000000001103"))
             Dim view = s.Open("Summary")
             Dim rows As List(Of cEBTStockLocalThreshold) = P(view).Data.cFilteredThresholdList
             Assert.Equal(6, rows.Count)
@@ -214,9 +219,7 @@ Public Class JobTests
     Public Sub Job03_ShipmentFiltersListTheirShipments()
         Using s As New ShellRun()
             ' 12/01 is received: the agency's shipment of 12/05 is the only one not received.
-            Dim stored = s.Stored()
-            stored.Shipments.RemoveAll(Function(x) x.ID = New Guid("50000000-0000-0000-0000-000000000001"))
-            stored.Write(s.DataFile)
+            s.Change(Sub(d) d.Shipments.RemoveAll(Function(x) x.ID = New Guid("50000000-0000-0000-0000-000000000001")))
             Dim view = s.Open("Shipment Receiving")
             Dim shown = Function() CType(P(view).Data.cFilteredShipmentList, IEnumerable(Of cEBTStockStateShipment)).Select(Function(x) x.ID.ToString().Last()).ToArray()
             Assert.Equal("2", shown())
@@ -256,11 +259,11 @@ Public Class JobTests
     Public Sub Job04_ReceivingWritesOneTransactionPerCard()
         Using s As New ShellRun()
             ' Neither the updater nor the verifier of the shipment was ever set.
-            Dim stored = s.Stored()
-            Dim unset = stored.Shipments.Single(Function(x) x.ID = New Guid("50000000-0000-0000-0000-000000000001"))
-            unset.UpdateStfpID = Nothing
-            unset.VerifyStfpID = Nothing
-            stored.Write(s.DataFile)
+            s.Change(Sub(d)
+                         Dim unset = d.Shipments.Single(Function(x) x.ID = New Guid("50000000-0000-0000-0000-000000000001"))
+                         unset.UpdateStfpID = Nothing
+                         unset.VerifyStfpID = Nothing
+                     End Sub)
             Dim view = s.Open("Shipment Receiving")
             ShellRun.Find(Of Button)(view, "&Edit").PerformClick()
             Assert.Contains("Total Quantity in receiving details must equal Quantity Shipped.", s.Messages)
@@ -361,9 +364,7 @@ Public Class JobTests
     Public Sub Job08_AdjustmentsCheckTheCardsAndSave()
         Using s As New ShellRun()
             ' This card of agency 11 is held at the agency with no clinic ID at all.
-            Dim stored = s.Stored()
-            stored.Cards.Single(Function(c) c.CardNr = 5077000000060035D).EBTCardTransactionList.Last().Cln_ID = Nothing
-            stored.Write(s.DataFile)
+            s.Change(Sub(d) d.Cards.Single(Function(c) c.CardNr = 5077000000060035D).EBTCardTransactionList.Last().Cln_ID = Nothing)
             Dim view = s.Open("Adjustments")
             Dim picker = Ctl(Of ComboBox)(view, "cboLocalAgency")
             picker.SelectedIndex = 0
