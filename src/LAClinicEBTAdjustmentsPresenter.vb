@@ -246,7 +246,7 @@ Public Class LAClinicEBTAdjustmentsPresenter
     ''' </summary>
     Private ReadOnly Property RequiredDate() As DateTime
         Get
-            If _requiredDate.Equals(Date.MinValue) OrElse _requiredDate.Equals(Date.MinValue) Then
+            If _requiredDate.Equals(Date.MinValue) Then
                 Dim sysParamValue As cSystemParameter = _sysParamService.GetSystemParameter("Operations.StockInventoryTransactionHistory")
                 If sysParamValue.IntegerValue.HasValue Then
                     Me._requiredDate = Date.Today.AddMonths(-sysParamValue.IntegerValue.Value)
@@ -626,7 +626,7 @@ Public Class LAClinicEBTAdjustmentsPresenter
         ' round trip keeps it exact.
         Dim strPartialCardnumber As String = cardNumber.ToString().Substring(0, cardNumber.ToString().Length - 1)
         Dim tempCardNumber As Decimal = CDec(CDbl(strPartialCardnumber) + iteration - 1)
-        Return Decimal.Parse(CStr(_checkDigit.calculateCheckDigit(tempCardNumber.ToString())))
+        Return Decimal.Parse(_checkDigit.calculateCheckDigit(tempCardNumber.ToString()))
 
     End Function
 
@@ -698,12 +698,12 @@ Public Class LAClinicEBTAdjustmentsPresenter
         If adjItem.isNew AndAlso adjItem.BeginCardNr <> 0 AndAlso adjItem.AdjustmentQty <> 0 Then
             Dim seqCardNr As Decimal
             seqCardNr = adjItem.BeginCardNr
-            For i As Integer = 1 To CInt(adjItem.Quantity)
+            For i As Integer = 1 To adjItem.Quantity
                 Dim foundCard As Boolean = False
                 Dim first As Integer = 0
                 ' The binary search finds a card only when cEBTCardReadOnlyList is sorted
                 ' ascending by CardNr. An empty list gives last = -1, so no lookup is made.
-                Dim last As Integer = CInt(_LAClinicEBTDatasetEntity.cEBTCardReadOnlyList.Count - 1)
+                Dim last As Integer = _LAClinicEBTDatasetEntity.cEBTCardReadOnlyList.Count - 1
                 'make this a binary search since file may not be in sequential order (due to requirements that clinics can add new cards at any time)
                 Do While Not foundCard AndAlso first <= last
                     Dim index As Integer = (first + last) \ 2
@@ -721,7 +721,7 @@ Public Class LAClinicEBTAdjustmentsPresenter
 
                 Dim strPartialCardnumber As String = seqCardNr.ToString().Substring(0, seqCardNr.ToString().Length - 1)
                 Dim tempCardNumber As Decimal = CDec(CDbl(strPartialCardnumber) + 1)
-                seqCardNr = Decimal.Parse(CStr(_checkDigit.calculateCheckDigit(tempCardNumber.ToString())))
+                seqCardNr = Decimal.Parse(_checkDigit.calculateCheckDigit(tempCardNumber.ToString()))
 
             Next
         End If
@@ -1062,7 +1062,7 @@ Public Class LAClinicEBTAdjustmentsPresenter
     ''' message box is shown and the earlier card number is kept.
     ''' </summary>
     Public Sub GetEBTCard()
-        Dim ebtCardNumber As String = CStr(0)
+        Dim ebtCardNumber As String = "0"
         Dim cardReader As EDIS.EDIS = Nothing
         Dim pan As String = String.Empty
         Dim errStr As String

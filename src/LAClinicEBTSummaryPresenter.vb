@@ -386,7 +386,7 @@ Public Class LAClinicEBTSummaryPresenter
 
         For Each vr As WICValidationResult In results
             Dim msg As cErrorMessage = errorMgr.GetErrorMessage(Convert.ToInt32(vr.Message))
-            msg.PublicErrorDc = String.Format(msg.PublicErrorDc, CType(vr, WICValidationResult).Parameters)
+            msg.PublicErrorDc = String.Format(msg.PublicErrorDc, vr.Parameters)
             _strErrorMsg.AppendLine(msg.PublicErrorDc)
 
             messages.Add(msg)

@@ -81,8 +81,8 @@ Partial Public Class OPLAClinicEBTCardInventoryShipRec
     ''' <remarks></remarks>
     Protected Overrides Sub SetSecurity()
         If Me.ViewName IsNot Nothing AndAlso _presenter.Data.cFilteredShipmentList.Count > 0 AndAlso bsShipments.Position >= 0 Then
-            Dim _currentLA As cEBTStockStateShipment = CType(_presenter.Data.cFilteredShipmentList(bsShipments.Position), cEBTStockStateShipment)
-            Dim Local As IUnitAccess = CType(_presenter.Setsecurity(_currentLA.LA_ID, _currentLA.Cln_ID), IUnitAccess)
+            Dim _currentLA As cEBTStockStateShipment = _presenter.Data.cFilteredShipmentList(bsShipments.Position)
+            Dim Local As IUnitAccess = _presenter.Setsecurity(_currentLA.LA_ID, _currentLA.Cln_ID)
             If Not Local Is Nothing Then
                 ' Editing is allowed only under Shipped Not Received, even with edit rights.
                 _canEdit = (Local.CanEdit AndAlso rdoShippedNotReceived.Checked)
@@ -221,7 +221,7 @@ Partial Public Class OPLAClinicEBTCardInventoryShipRec
             ' entry in the underlying list, which CurrencyManager.Refresh pushes to the grid.
             If Not CurrentItem Is Nothing AndAlso CurrentItem.isNew() Then
                 _presenter.RemoveEBTCardTransactions(CType(bsShipmentDetail.Current, cEBTStockStateShipmentDetail))
-                CType(CurrentShippedItem.cEBTStockStateShipmentDetailList, List(Of cEBTStockStateShipmentDetail)).Remove(CType(bsShipmentDetail.Current, cEBTStockStateShipmentDetail))
+                CurrentShippedItem.cEBTStockStateShipmentDetailList.Remove(CType(bsShipmentDetail.Current, cEBTStockStateShipmentDetail))
                 bsShipmentDetail.CurrencyManager.Refresh()
                 NavigatorControl.EnableNavigation = _presenter.Validate(CurrentShippedItem, rdoShippedNotReceived.Checked)
                 grdReceivingDetails.RowValid = True
@@ -397,12 +397,7 @@ Partial Public Class OPLAClinicEBTCardInventoryShipRec
                 _presenter.UpdateEBTCardList()
                 _presenter.Data.cFilteredShipmentList.Clear()
             End If
-            'Define the check
-            Dim flag As Boolean = True
-
-            ' flag is True, so each branch compares True with one radio button, and the branch for
-            ' whichever filter is checked runs.
-            If flag = rdoShippedNotReceived.Checked Then
+            If rdoShippedNotReceived.Checked Then
                 For Each CurrentItem As cEBTStockStateShipment In _presenter.ShipmentList
                     If Not CurrentItem.ReceivedDt.HasValue OrElse CurrentItem.ReceivedDt.Value = DateTime.MinValue Then
                         If CurrentItem.VerifyStfpID.GetValueOrDefault() = Guid.Empty Then
@@ -410,13 +405,13 @@ Partial Public Class OPLAClinicEBTCardInventoryShipRec
                         End If
                     End If
                 Next
-            ElseIf flag = rdoReceivedAndVerified.Checked Then
+            ElseIf rdoReceivedAndVerified.Checked Then
                 For Each CurrentItem As cEBTStockStateShipment In _presenter.ShipmentList
                     If (CurrentItem.ReceivedDt.HasValue AndAlso CurrentItem.ReceivedDt.Value <> DateTime.MinValue) AndAlso (CurrentItem.VerifyStfpID.HasValue AndAlso CurrentItem.VerifyStfpID.Value <> Guid.Empty) Then
                         If CurrentItem.UpdateStfpID.GetValueOrDefault() <> Guid.Empty Then _presenter.Data.cFilteredShipmentList.Add(CurrentItem)
                     End If
                 Next
-            ElseIf flag = rdoReceivedNotVerified.Checked Then
+            ElseIf rdoReceivedNotVerified.Checked Then
                 For Each CurrentItem As cEBTStockStateShipment In _presenter.ShipmentList
                     If (CurrentItem.ReceivedDt.HasValue AndAlso CurrentItem.ReceivedDt.Value <> DateTimeOffset.MinValue) Then
                         If CurrentItem.UpdateStfpID.GetValueOrDefault() <> Guid.Empty AndAlso (Not CurrentItem.VerifyStfpID.HasValue OrElse _
