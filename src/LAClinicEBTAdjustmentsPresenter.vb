@@ -1064,7 +1064,7 @@ Public Class LAClinicEBTAdjustmentsPresenter
     Public Sub GetEBTCard()
         Dim ebtCardNumber As String = "0"
         Dim cardReader As EDIS.EDIS = Nothing
-        Dim pan As String = String.Empty
+        Dim initializeError As String = String.Empty
         Dim errStr As String
 
         RaiseEvent ShowStatusMessageWithLock(Me, New EventArgs(Of String, Boolean)(EDISInsertText, True))
@@ -1076,9 +1076,9 @@ Public Class LAClinicEBTAdjustmentsPresenter
         End If
 
         errStr = String.Empty
-        pan = _edisService.InitializeEDIS()
+        initializeError = _edisService.InitializeEDIS()
 
-        If String.IsNullOrWhiteSpace(pan) Then
+        If String.IsNullOrWhiteSpace(initializeError) Then
             cardReader = _edisService.EDIS
 
             'DR 359: Pass text value ...
@@ -1099,7 +1099,7 @@ Public Class LAClinicEBTAdjustmentsPresenter
                 errStr = theError.PublicErrorCd.ToString() & " " & theError.PublicErrorDc & " " & ebtCardNumber  'REread the card
             End If
         Else
-            errStr = pan 'if any error returned
+            errStr = initializeError 'if any error returned
         End If
 
         If Not String.IsNullOrWhiteSpace(errStr) Then 'Retry loop is being performed by EDIS controller. If anything coming here, show an error and close the form...

@@ -722,10 +722,10 @@ Public Class LAClinicEBTShipmentPresenter
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function GetDeleteConfirmation() As Boolean
-        Dim errorMesssage As cErrorMessage = WorkItem.Services.Get(Of IErrorMessageService)().GetErrorMessage(9040)
+        Dim errorMessage As cErrorMessage = WorkItem.Services.Get(Of IErrorMessageService)().GetErrorMessage(9040)
         ' Fills the placeholder in message 9040 with the item name.
-        errorMesssage.PublicErrorDc = String.Format(errorMesssage.PublicErrorDc, "Shipment Record")
-        Return MessageBox.Show(errorMesssage.PublicErrorDc, "Delete Confirmation", MessageBoxButtons.YesNo, MessageBoxIcon.Question).Equals(System.Windows.Forms.DialogResult.Yes)
+        errorMessage.PublicErrorDc = String.Format(errorMessage.PublicErrorDc, "Shipment Record")
+        Return MessageBox.Show(errorMessage.PublicErrorDc, "Delete Confirmation", MessageBoxButtons.YesNo, MessageBoxIcon.Question).Equals(System.Windows.Forms.DialogResult.Yes)
     End Function
 
     ''' <summary>

@@ -189,7 +189,7 @@ Partial Public Class OPLAClinicEBTCardInventoryAdjustments
     ''' This handles SelectionChangeCommitted, so only a user's choice triggers it. Programmatic
     ''' index changes do not.
     ''' </summary>
-    Private Sub cboLocalAgency_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboLocalAgency.SelectionChangeCommitted
+    Private Sub cboLocalAgency_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboLocalAgency.SelectionChangeCommitted
         OnLAClinicSelected()
     End Sub
 

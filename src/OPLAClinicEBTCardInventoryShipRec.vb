@@ -81,12 +81,12 @@ Partial Public Class OPLAClinicEBTCardInventoryShipRec
     ''' <remarks></remarks>
     Protected Overrides Sub SetSecurity()
         If Me.ViewName IsNot Nothing AndAlso _presenter.Data.cFilteredShipmentList.Count > 0 AndAlso bsShipments.Position >= 0 Then
-            Dim _currentLA As cEBTStockStateShipment = _presenter.Data.cFilteredShipmentList(bsShipments.Position)
-            Dim Local As IUnitAccess = _presenter.Setsecurity(_currentLA.LA_ID, _currentLA.Cln_ID)
-            If Not Local Is Nothing Then
+            Dim currentShipment As cEBTStockStateShipment = _presenter.Data.cFilteredShipmentList(bsShipments.Position)
+            Dim unitAccess As IUnitAccess = _presenter.Setsecurity(currentShipment.LA_ID, currentShipment.Cln_ID)
+            If Not unitAccess Is Nothing Then
                 ' Editing is allowed only under Shipped Not Received, even with edit rights.
-                _canEdit = (Local.CanEdit AndAlso rdoShippedNotReceived.Checked)
-                _enableVerify = (Local.CanEdit)
+                _canEdit = (unitAccess.CanEdit AndAlso rdoShippedNotReceived.Checked)
+                _enableVerify = (unitAccess.CanEdit)
             Else
                 _canEdit = False
                 _enableVerify = False
@@ -361,26 +361,26 @@ Partial Public Class OPLAClinicEBTCardInventoryShipRec
     End Sub
 
     Private Function EnableButtonVerify() As Boolean
-        Dim _flag As Boolean = False
+        Dim canVerify As Boolean = False
         If bsShipments.Position >= 0 AndAlso Not bsShipments.Current Is Nothing Then
-            Dim _stateShipment As cEBTStockStateShipment = CType(bsShipments.Current, cEBTStockStateShipment)
+            Dim currentShipment As cEBTStockStateShipment = CType(bsShipments.Current, cEBTStockStateShipment)
 
             ' This is true only when the Received Not Verified filter is selected, since the three
             ' radio buttons exclude each other.
-            _flag = (Not rdoReceivedAndVerified.Checked AndAlso Not rdoShippedNotReceived.Checked) OrElse (rdoReceivedNotVerified.Checked)
+            canVerify = (Not rdoReceivedAndVerified.Checked AndAlso Not rdoShippedNotReceived.Checked) OrElse (rdoReceivedNotVerified.Checked)
 
-            If _flag Then
+            If canVerify Then
                 ' Verify stays disabled while no one has recorded the receipt, or when the current
                 ' user recorded it. A second user must verify.
-                If Not _stateShipment.UpdateStfpID.HasValue OrElse (_stateShipment.UpdateStfpID.HasValue AndAlso _stateShipment.UpdateStfpID.Value.Equals(_presenter.stfpID)) Then
-                    _flag = False
+                If Not currentShipment.UpdateStfpID.HasValue OrElse (currentShipment.UpdateStfpID.HasValue AndAlso currentShipment.UpdateStfpID.Value.Equals(_presenter.stfpID)) Then
+                    canVerify = False
                 End If
             End If
         End If
 
         ' It also needs _enableVerify, which SetSecurity derives from the unit's CanEdit right,
         ' whatever the filter.
-        Return _flag AndAlso _enableVerify
+        Return canVerify AndAlso _enableVerify
     End Function
 
     Private Sub ToggleBtnVerifyAndEdit()

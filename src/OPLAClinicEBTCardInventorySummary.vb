@@ -236,7 +236,7 @@ Public Class OPLAClinicEBTCardInventorySummary
         CheckAndSetCurrentOnOrder()
     End Sub
 
-    Private Sub dtmCurrentOrderDate_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtmCurrentOrderDate.Validated
+    Private Sub dtmCurrentOrderDate_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtmCurrentOrderDate.Validated
         CheckAndSetCurrentOnOrder()
     End Sub
 
