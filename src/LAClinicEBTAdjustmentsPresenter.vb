@@ -258,7 +258,7 @@ Public Class LAClinicEBTAdjustmentsPresenter
 
     Public ReadOnly Property NotReceivedReason() As cCodeType
         Get
-            Return Me._codeService.GetCodeList(20, True)
+            Return Me._codeService.GetCodeList(WICEnums.CodeSourceEnum.EBTCardTranNotReceivedReason, True)
         End Get
     End Property
 

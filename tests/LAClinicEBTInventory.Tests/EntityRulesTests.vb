@@ -3,7 +3,7 @@ Imports TALMEBEX.Infrastructure.Interface
 Imports TALMEBEX.LAClinicEBTInventory.Interface.BusinessEntities
 
 ''' <summary>
-''' The rules the Summary, Shipment Receiving and Adjustments views show (jobs 2, 4 and 8).
+''' The rules the Summary, Shipment Receiving and Adjustments views show.
 ''' </summary>
 Public Class EntityRulesTests
 

@@ -9,7 +9,7 @@ Imports TALMEBEX.Services
 Imports TALMEBEX.Services.Operations.BusinessObjects
 
 ''' <summary>
-''' What a Save sends: the dates, the audit stamps and the rows that need saving (jobs 2, 4, 5, 8).
+''' What a Save sends: the dates, the audit stamps and the rows that need saving.
 ''' </summary>
 Public Class TranslationTests
     Implements IDisposable

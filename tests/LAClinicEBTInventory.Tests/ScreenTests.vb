@@ -132,7 +132,7 @@ Friend Class ShellRun
 
 End Class
 
-Public Class JobTests
+Public Class ScreenTests
 
     Private Shared ReadOnly LA11 As New Guid("a0000000-0000-0000-0000-000000000011")
     Private Shared ReadOnly Clinic1101 As New Guid("c0000000-0000-0000-0000-000000001101")
@@ -161,7 +161,7 @@ Public Class JobTests
     End Function
 
     <Fact>
-    Public Sub Job01_SummaryShowsOneRowPerUnitWithItsFigures()
+    Public Sub SummaryShowsOneRowPerUnitWithItsFigures()
         Using s As New ShellRun()
             ' A card of agency 11 held in its satellite clinic, which is no inventory point, still
             ' counts at the agency.
@@ -181,7 +181,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job02_SummaryEditKeepsThePairRuleAndSaves()
+    Public Sub SummaryEditKeepsThePairRuleAndSaves()
         Using s As New ShellRun()
             Dim view = CType(s.Open("Summary"), BaseClass_Navigator_Form)
             Pick(view, 2)
@@ -216,7 +216,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job03_ShipmentFiltersListTheirShipments()
+    Public Sub ShipmentFiltersListTheirShipments()
         Using s As New ShellRun()
             ' 12/01 is received: the agency's shipment of 12/05 is the only one not received.
             s.Change(Sub(d) d.Shipments.RemoveAll(Function(x) x.ID = New Guid("50000000-0000-0000-0000-000000000001")))
@@ -256,7 +256,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job04_ReceivingWritesOneTransactionPerCard()
+    Public Sub ReceivingWritesOneTransactionPerCard()
         Using s As New ShellRun()
             ' Neither the updater nor the verifier of the shipment was ever set.
             s.Change(Sub(d)
@@ -295,7 +295,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job05_VerifyByASecondUserClearsTheOrder()
+    Public Sub VerifyByASecondUserClearsTheOrder()
         Using s As New ShellRun("mjones")
             Dim view = s.Open("Shipment Receiving")
             Ctl(Of RadioButton)(view, "rdoReceivedNotVerified").PerformClick()
@@ -318,7 +318,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job06_TheCardReaderFillsBeginPan()
+    Public Sub TheCardReaderFillsBeginPan()
         Using s As New ShellRun(pan:="5077000000010014")
             Dim view = s.Open("Shipment Receiving")
             ShellRun.Find(Of Button)(view, "&Edit").PerformClick()
@@ -339,7 +339,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job07_AdjustmentPickerFollowsThePermissionLevel()
+    Public Sub AdjustmentPickerFollowsThePermissionLevel()
         Using s As New ShellRun()
             Dim view = s.Open("Adjustments")
             Dim picker = Ctl(Of ComboBox)(view, "cboLocalAgency")
@@ -361,7 +361,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job08_AdjustmentsCheckTheCardsAndSave()
+    Public Sub AdjustmentsCheckTheCardsAndSave()
         Using s As New ShellRun()
             ' This card of agency 11 is held at the agency with no clinic ID at all.
             s.Change(Sub(d) d.Cards.Single(Function(c) c.CardNr = 5077000000060035D).EBTCardTransactionList.Last().Cln_ID = Nothing)
@@ -409,7 +409,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job09_MovingBetweenViewsKeepsUnsavedWork()
+    Public Sub MovingBetweenViewsKeepsUnsavedWork()
         Using s As New ShellRun()
             Dim view = s.Open("Summary")
             Pick(view, 2)
@@ -426,7 +426,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job10_StatusAndMessagesReachTheShell()
+    Public Sub StatusAndMessagesReachTheShell()
         Using s As New ShellRun()
             Dim node = s.Main.Navigation.Nodes(0).Nodes(2)
             s.Main.Navigation.SelectedNode = node
@@ -452,7 +452,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job11_APersonOfOneAgencySeesAndEditsOnlyIt()
+    Public Sub APersonOfOneAgencySeesAndEditsOnlyIt()
         Using s As New ShellRun("lalimited")
             Dim summary = CType(s.Open("Summary"), BaseClass_Navigator_Form)
             Dim rows As List(Of cEBTStockLocalThreshold) = P(summary).Data.cFilteredThresholdList
