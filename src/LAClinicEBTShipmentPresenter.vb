@@ -804,7 +804,7 @@ Public Class LAClinicEBTShipmentPresenter
 #End Region
 
     Public Sub GetEBTCard()
-        Dim ebtCardNr As String = 0
+        Dim ebtCardNr As String = "0"
         Dim ebtCardEDIS As EDIS.EDIS = Nothing
 
         'Status message to display EDIS access while reading the EDIS
